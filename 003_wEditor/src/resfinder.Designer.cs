@@ -1,0 +1,5 @@
+internal class resfinder {
+    
+    public resfinder() {
+    }
+}
