@@ -1,0 +1,771 @@
+Namespace RAPIER
+''' <summary>
+''' The program's globals, its start and the procedures the forms call.
+''' Paths are written with "\" like the rest of the program; NativePath turns them into the
+''' platform's form where they are handed to another program.
+''' </summary>
+Public Module Main
+
+    'Setting a global version of FrmMain (set by FrmMain_Load)
+    Public FrmMainAccess As FrmMain
+
+    'Paths
+    Public StrRAPIERDirectory As String = ""
+    Public StrModuleDirectory As String = ""
+    Public StrToolsDirectory As String = ""
+    Public StrResultsDirectory As String = ""
+    Public StrMachineNameDateTimeAtLaunch As String = ""
+    Public StrLogDirectory As String = ""
+    Public StrRAPIERLogFile As String = ""
+    Public StrRAPIERZipFile As String = ""
+
+    'Server
+    Public StrCurrentVersionURL As String = ""
+    Public StrUploadURL As String = ""
+    Public BolOnlineCheck As Boolean = True
+    Public BolOnline As Boolean = False
+    Public StrAutoUpdateMode As String = ""
+    Public BolUpdateRAPIEREXENeeded As Boolean = False
+    Public StrRAPIEREXERemoteURL As String = ""
+    Public StrRAPIEREXELocalFile As String = ""
+
+    'Modules: one entry per module, in list order
+    '(0) name, (1) script path, (2) Fast/Slow, (3) description, (4) configuration, (5) required files
+    Public ArrModules As String()() = New String()() {}
+    Public ArrModulesIncludedList As String() = Nothing
+    Public StrSelectMode As String = ""
+
+    'Run settings
+    Public BolEnableGUI As Boolean = True
+    Public StrRAPIERRunDescription As String = ""
+    Public BolRAPIERRunDescriptionRequired As Boolean = False
+    Public BolZIPResults As Boolean = True
+    Public BolUploadResults As Boolean = True
+    Public BolForensicIntegrityCheck As Boolean = False
+    Public BolCancelFlag As Boolean = False
+    Public DTTotalExecutionTime As Long = 0
+    Public StrProcessPriority As String = "Normal"
+    Public StrProcessOwner As String = ""
+
+    'Remote run
+    Public BolRemoteRun As Boolean = False
+    Public StrRemoteSystemName As String = ""
+    Public StrRemoteUserName As String = ""
+    Public StrRemotePassword As String = ""
+    Public BolRemoteRunInteractive As Boolean = False
+    Public BolRemoteResultsRetain As Boolean = False
+    Public StrRemoteResultsPath As String = ""
+    Public BolRemoteAuthCanceled As Boolean = False
+    Public StrRAPIERRemoteEXEFile As String = ""
+
+    Private Const StrModuleDescriptorFile As String = "module.ini"
+
+#Region "Start"
+
+    <STAThread()>
+    Public Sub Main()
+        Call SetStartupValues(IO.Path.GetDirectoryName(GetType(Main).Assembly.Location))
+        Call ReadCommandLine(Environment.GetCommandLineArgs().Skip(1).ToArray())
+
+        'FrmMain_Load does the rest (splash, modules, online check, silent and remote runs)
+        Application.Run(New FrmMain)
+
+        'Closing the main window does not reach EndProgram by itself
+        Call EndProgram(0)
+    End Sub
+
+    ''' <summary>Sets the paths of the install in StrInstallDirectory and of this run, and the defaults.</summary>
+    Public Sub SetStartupValues(ByVal StrInstallDirectory As String)
+        Dim DTLaunch As Date = Now
+
+        StrRAPIERDirectory = StrInstallDirectory.TrimEnd("\"c, "/"c)
+        StrModuleDirectory = StrRAPIERDirectory & "\Modules"
+        StrToolsDirectory = StrRAPIERDirectory & "\tools"
+        StrResultsDirectory = StrRAPIERDirectory & "\Results"
+
+        'MACHINE\date\time: three levels below Results, so "\..\..\..\" of this run's folder is Results
+        StrMachineNameDateTimeAtLaunch = Environment.MachineName & "\" & Format(DTLaunch, "yyyy-MM-dd") & "\" & Format(DTLaunch, "HH-mm-ss")
+        StrLogDirectory = StrResultsDirectory & "\" & StrMachineNameDateTimeAtLaunch
+        StrRAPIERLogFile = StrLogDirectory & "\RAPIER.log"
+        StrRAPIERZipFile = StrResultsDirectory & "\" & Replace(StrMachineNameDateTimeAtLaunch, "\", "-") & ".zip"
+
+        StrProcessOwner = Environment.UserDomainName & "\" & Environment.UserName
+        StrProcessPriority = "Normal"
+        ArrModules = New String()() {}
+        ArrModulesIncludedList = Nothing
+        StrSelectMode = ""
+        StrRAPIERRunDescription = ""
+        BolRAPIERRunDescriptionRequired = False
+        BolEnableGUI = True
+        BolOnlineCheck = True
+        BolOnline = False
+        StrAutoUpdateMode = ""
+        BolZIPResults = True
+        BolUploadResults = True
+        BolForensicIntegrityCheck = False
+        BolRemoteRun = False
+    End Sub
+
+    ''' <summary>
+    ''' Reads the switches: /nogui, /select:Fast|Slow|All, /modules:Name1,Name2, /description:text,
+    ''' /descriptionrequired, /noonlinecheck, /autoupdate:full|updateonly|checkonly.
+    ''' Switches may start with "/" or "-"; anything else (such as "updated") is left alone.
+    ''' </summary>
+    Public Sub ReadCommandLine(ByVal StrArguments() As String)
+        Dim StrArgument As String
+        Dim StrSwitch As String
+        Dim StrValue As String
+        Dim IntColon As Integer
+
+        For Each StrArgument In StrArguments
+            If Len(StrArgument) < 2 OrElse Not (StrArgument.StartsWith("/") Or StrArgument.StartsWith("-")) Then
+                Continue For
+            End If
+
+            IntColon = InStr(StrArgument, ":")
+            If IntColon > 0 Then
+                StrSwitch = LCase(Mid(StrArgument, 2, IntColon - 2))
+                StrValue = Mid(StrArgument, IntColon + 1)
+            Else
+                StrSwitch = LCase(Mid(StrArgument, 2))
+                StrValue = ""
+            End If
+
+            Select Case StrSwitch
+                Case "nogui"
+                    BolEnableGUI = False
+                Case "select"
+                    StrSelectMode = StrConv(StrValue, VbStrConv.ProperCase)
+                Case "modules"
+                    ArrModulesIncludedList = Split(StrValue, ",")
+                Case "description"
+                    StrRAPIERRunDescription = StrValue
+                Case "descriptionrequired"
+                    BolRAPIERRunDescriptionRequired = True
+                Case "noonlinecheck"
+                    BolOnlineCheck = False
+                Case "autoupdate"
+                    StrAutoUpdateMode = LCase(StrValue)
+            End Select
+        Next
+    End Sub
+
+    Public Sub EndProgram(ByVal IntExitCode As Integer)
+        WriteLineToLogFile("Exiting RAPIER with exit code " & CStr(IntExitCode))
+
+        Environment.Exit(IntExitCode)
+    End Sub
+
+#End Region
+
+#Region "Logging"
+
+    Public Sub WriteLineToLogFile(ByVal StrLine As String)
+        Try
+            IO.Directory.CreateDirectory(ParentDirectory(StrRAPIERLogFile))
+            IO.File.AppendAllText(StrRAPIERLogFile, Format(Now, "yyyy-MM-dd HH:mm:ss") & vbTab & StrLine & vbNewLine)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Public Function CharacterCount(ByVal StrText As String) As Integer
+        Return Len(StrText)
+    End Function
+
+    Public Sub WriteApplicationEventLogEntry(ByVal StrText As String)
+        Try
+            If Not EventLog.SourceExists("RAPIER") Then
+                EventLog.CreateEventSource("RAPIER", "Application")
+            End If
+
+            EventLog.WriteEntry("RAPIER", StrText, EventLogEntryType.Information)
+
+            WriteLineToLogFile("Application event log entry written")
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to write the Application event log entry: " & ex.Message)
+        End Try
+    End Sub
+
+    Public Sub OpenResultsDirectory()
+        DirectoryCreate(StrResultsDirectory)
+
+        Try
+            'Explorer on Windows, elsewhere the desktop's file manager through xdg-open
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                Process.Start("explorer.exe", """" & StrResultsDirectory & """")
+            Else
+                Process.Start(New ProcessStartInfo("xdg-open", """" & NativePath(StrResultsDirectory) & """") With {.UseShellExecute = False})
+            End If
+
+            WriteLineToLogFile("Opened Results Directory " & StrResultsDirectory)
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to open Results Directory " & StrResultsDirectory & ": " & ex.Message)
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Local file system"
+
+    Public Function FileExists(ByVal StrPath As String) As Boolean
+        Return IO.File.Exists(StrPath)
+    End Function
+
+    Public Function DirectoryExists(ByVal StrPath As String) As Boolean
+        Return IO.Directory.Exists(StrPath)
+    End Function
+
+    Public Sub DirectoryCreate(ByVal StrPath As String)
+        Try
+            IO.Directory.CreateDirectory(StrPath)
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to create directory " & StrPath & ": " & ex.Message)
+        End Try
+    End Sub
+
+    Public Sub DirectoryRemove(ByVal StrPath As String)
+        Dim StrFile As String
+
+        Try
+            For Each StrFile In IO.Directory.GetFiles(StrPath, "*", IO.SearchOption.AllDirectories)
+                IO.File.SetAttributes(StrFile, IO.FileAttributes.Normal)
+            Next
+
+            IO.Directory.Delete(StrPath, True)
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to remove directory " & StrPath & ": " & ex.Message)
+        End Try
+    End Sub
+
+    Public Sub FileDelete(ByVal StrPath As String)
+        Try
+            IO.File.SetAttributes(StrPath, IO.FileAttributes.Normal)
+            IO.File.Delete(StrPath)
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to delete " & StrPath & ": " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>Copies a folder and everything below it; existing files are overwritten.</summary>
+    Public Sub DirectoryCopy(ByVal StrSource As String, ByVal StrDestination As String)
+        Dim StrEntry() As String
+
+        'The list is taken before copying, so a destination inside the source is not copied into itself
+        For Each StrEntry In DirectoryListing(StrSource)
+            Dim StrName As String = Mid(StrEntry(0), Len(StrSource.TrimEnd("\"c, "/"c)) + 2)
+            Try
+                If StrEntry(1) = "file" Then
+                    IO.Directory.CreateDirectory(StrDestination)
+                    IO.File.Copy(StrEntry(0), StrDestination & "\" & StrName, True)
+                ElseIf IO.Path.GetFullPath(NativePath(StrEntry(0))) <> IO.Path.GetFullPath(NativePath(StrDestination)) Then
+                    DirectoryCopy(StrEntry(0), StrDestination & "\" & StrName)
+                End If
+            Catch ex As Exception
+                WriteLineToLogFile("Unable to copy " & StrEntry(0) & ": " & ex.Message)
+            End Try
+        Next
+    End Sub
+
+    ''' <summary>Immediate children of a folder: (0) full path, (1) "file" or "directory".</summary>
+    Public Function DirectoryListing(ByVal StrDirectory As String) As String()()
+        Dim LstEntries As New List(Of String())
+        Dim StrBase As String = StrDirectory.TrimEnd("\"c, "/"c)
+        Dim StrPath As String
+
+        Try
+            For Each StrPath In IO.Directory.GetDirectories(StrDirectory)
+                LstEntries.Add(New String() {StrBase & "\" & IO.Path.GetFileName(StrPath), "directory"})
+            Next
+            For Each StrPath In IO.Directory.GetFiles(StrDirectory)
+                LstEntries.Add(New String() {StrBase & "\" & IO.Path.GetFileName(StrPath), "file"})
+            Next
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to list " & StrDirectory & ": " & ex.Message)
+        End Try
+
+        Return LstEntries.ToArray()
+    End Function
+
+    Public Function FileVersion(ByVal StrPath As String) As String
+        Dim StrFile As String
+
+        Try
+            'The version reader needs the name in its stored letter case
+            For Each StrFile In IO.Directory.GetFiles(ParentDirectory(StrPath))
+                If String.Equals(IO.Path.GetFileName(StrFile), Mid(StrPath, Len(ParentDirectory(StrPath)) + 2), StringComparison.OrdinalIgnoreCase) Then
+                    StrPath = StrFile
+                End If
+            Next
+
+            With FileVersionInfo.GetVersionInfo(StrPath)
+                Return String.Format("{0}.{1}.{2}.{3}", .FileMajorPart, .FileMinorPart, .FileBuildPart, .FilePrivatePart)
+            End With
+        Catch ex As Exception
+            Return "0.0.0.0"
+        End Try
+    End Function
+
+    ''' <summary>Last write time (UTC) as yyyy-MM-dd HH:mm:ss; "" when unknown.</summary>
+    Public Function FileDate(ByVal StrPath As String) As String
+        Try
+            Return IO.File.GetLastWriteTimeUtc(StrPath).ToString("yyyy-MM-dd HH:mm:ss")
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    ''' <summary>Size in bytes as digits; "" when unknown.</summary>
+    Public Function FileSize(ByVal StrPath As String) As String
+        Try
+            Return CStr(New IO.FileInfo(StrPath).Length)
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    ''' <summary>True when two FileDate values lie exactly one hour apart (a daylight saving shift).</summary>
+    Public Function TestDSTBug(ByVal StrLocalDate As String, ByVal StrRemoteDate As String) As Boolean
+        Dim DTLocal As Date
+        Dim DTRemote As Date
+
+        If Date.TryParseExact(StrLocalDate, "yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, DTLocal) _
+           And Date.TryParseExact(StrRemoteDate, "yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, DTRemote) Then
+            Return Math.Abs(DTLocal.Subtract(DTRemote).TotalSeconds) = 3600
+        End If
+
+        Return False
+    End Function
+
+    Public Function FileSHA1Checksum(ByVal StrPath As String) As String
+        Return FileChecksum(StrPath, Security.Cryptography.SHA1.Create())
+    End Function
+
+    Public Function FileMD5Checksum(ByVal StrPath As String) As String
+        Return FileChecksum(StrPath, Security.Cryptography.MD5.Create())
+    End Function
+
+    'Lower-case hex of the file's hash; "" when the file can't be read
+    Private Function FileChecksum(ByVal StrPath As String, ByVal Hash As Security.Cryptography.HashAlgorithm) As String
+        Try
+            Using FS As IO.FileStream = IO.File.OpenRead(StrPath)
+                Return BitConverter.ToString(Hash.ComputeHash(FS)).Replace("-", "").ToLowerInvariant()
+            End Using
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    'Folder part of a path written with "\" or "/"
+    Private Function ParentDirectory(ByVal StrPath As String) As String
+        Return Microsoft.VisualBasic.Left(StrPath, Math.Max(InStrRev(StrPath, "\"), InStrRev(StrPath, "/")) - 1)
+    End Function
+
+    'A path in the platform's own form, for other programs and for System.IO.Path
+    Private Function NativePath(ByVal StrPath As String) As String
+        Return StrPath.Replace("\"c, IO.Path.DirectorySeparatorChar)
+    End Function
+
+#End Region
+
+#Region "Modules"
+
+    ''' <summary>
+    ''' Fills ArrModules from the module folders under StrModuleDirectory, in folder name order.
+    ''' Each folder holds a module.ini with Name, Script, Speed, Description, Config and RequiredFiles.
+    ''' </summary>
+    Public Sub BuildModuleList()
+        Dim LstModules As New List(Of String())
+        Dim StrFolder As String
+        Dim StrModuleFolder As String
+
+        ArrModules = New String()() {}
+
+        Dim StrFolders As New List(Of String)
+        For Each StrFolder In IO.Directory.GetDirectories(StrModuleDirectory)
+            StrFolders.Add(IO.Path.GetFileName(StrFolder))
+        Next
+        StrFolders.Sort(StringComparer.OrdinalIgnoreCase)
+
+        For Each StrFolder In StrFolders
+            StrModuleFolder = StrModuleDirectory.TrimEnd("\"c, "/"c) & "\" & StrFolder
+
+            Dim DictModule As Dictionary(Of String, String) = ReadModuleDescriptor(StrModuleFolder)
+
+            If DictModule Is Nothing Then
+                WriteLineToLogFile(vbTab & "Skipping " & StrFolder & ": no " & StrModuleDescriptorFile)
+            ElseIf DictModule("Script") = "" Then
+                WriteLineToLogFile(vbTab & "Skipping " & StrFolder & ": no Script in " & StrModuleDescriptorFile)
+            Else
+                If DictModule("Name") = "" Then
+                    DictModule("Name") = StrFolder
+                End If
+
+                LstModules.Add(New String() {DictModule("Name"), StrModuleFolder & "\" & DictModule("Script"), DictModule("Speed"),
+                                             DictModule("Description"), DictModule("Config"), DictModule("RequiredFiles")})
+            End If
+        Next
+
+        ArrModules = LstModules.ToArray()
+    End Sub
+
+    'Key=Value lines of a module folder's descriptor; Nothing when the folder has none
+    Private Function ReadModuleDescriptor(ByVal StrModuleFolder As String) As Dictionary(Of String, String)
+        Dim StrDescriptor As String = StrModuleFolder & "\" & StrModuleDescriptorFile
+        Dim DictModule As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Dim StrLine As String
+        Dim StrKey As String
+
+        If Not IO.File.Exists(StrDescriptor) Then
+            Return Nothing
+        End If
+
+        For Each StrKey In New String() {"Name", "Script", "Speed", "Description", "Config", "RequiredFiles"}
+            DictModule(StrKey) = ""
+        Next
+
+        For Each StrLine In IO.File.ReadAllLines(StrDescriptor)
+            StrLine = Trim(StrLine)
+            If InStr(StrLine, "=") > 1 And Not StrLine.StartsWith(";") And Not StrLine.StartsWith("#") Then
+                DictModule(Trim(Microsoft.VisualBasic.Left(StrLine, InStr(StrLine, "=") - 1))) = Trim(Mid(StrLine, InStr(StrLine, "=") + 1))
+            End If
+        Next
+
+        Return DictModule
+    End Function
+
+    ''' <summary>True if the module's script and every file named in its RequiredFiles are present.</summary>
+    Public Function ValidateModuleRequiredFiles(ByVal StrModuleFolder As String) As Boolean
+        Dim DictModule As Dictionary(Of String, String) = ReadModuleDescriptor(StrModuleFolder)
+        Dim StrFile As String
+        Dim BolAllPresent As Boolean = True
+
+        If DictModule Is Nothing Then
+            Return False
+        End If
+
+        For Each StrFile In Split(DictModule("Script") & "," & DictModule("RequiredFiles"), ",")
+            StrFile = Trim(StrFile)
+            If StrFile <> "" AndAlso Not (FileExists(StrModuleFolder & "\" & StrFile) Or DirectoryExists(StrModuleFolder & "\" & StrFile)) Then
+                WriteLineToLogFile(vbTab & "Required file missing: " & StrModuleFolder & "\" & StrFile)
+                BolAllPresent = False
+            End If
+        Next
+
+        Return BolAllPresent
+    End Function
+
+    ''' <summary>
+    ''' Runs a module's script with this run's folder for it (StrLogDirectory\name) as working
+    ''' folder and first argument, at StrProcessPriority, and waits for it.
+    ''' </summary>
+    Public Function RunRAIPERModule(ByVal StrScriptPath As String) As Integer
+        Dim StrModule() As String
+        Dim StrModuleName As String = Mid(StrScriptPath, Math.Max(InStrRev(StrScriptPath, "\"), InStrRev(StrScriptPath, "/")) + 1)
+
+        For Each StrModule In ArrModules
+            If StrModule(1) = StrScriptPath Then
+                StrModuleName = StrModule(0)
+                Exit For
+            End If
+        Next
+
+        Dim StrOutputDirectory As String = StrLogDirectory & "\" & StrModuleName
+
+        DirectoryCreate(StrOutputDirectory)
+
+        Return RunScriptWait(StrScriptPath, """" & NativePath(StrOutputDirectory) & """", StrOutputDirectory, True)
+    End Function
+
+    ''' <summary>Runs the configuration program named in the module's Config, in the module's folder, and waits.</summary>
+    Public Sub ConfigureModule(ByVal StrModuleName As String)
+        Dim StrModule() As String
+
+        For Each StrModule In ArrModules
+            If StrModule(0) = StrModuleName And StrModule(4) <> "" Then
+                Dim StrModuleFolder As String = ParentDirectory(StrModule(1))
+
+                WriteLineToLogFile("Configuring " & StrModuleName)
+
+                RunScriptWait(StrModuleFolder & "\" & StrModule(4), "", StrModuleFolder, False)
+
+                Exit For
+            End If
+        Next
+    End Sub
+
+    'Starts a script by its type and waits for it while the window stays responsive; returns its exit code
+    Private Function RunScriptWait(ByVal StrScriptPath As String, ByVal StrArguments As String, ByVal StrWorkingDirectory As String, ByVal BolUsePriority As Boolean) As Integer
+        Dim StrScript As String = NativePath(StrScriptPath)
+        Dim PSI As New ProcessStartInfo
+
+        Select Case LCase(IO.Path.GetExtension(StrScript))
+            Case ".bat", ".cmd"
+                PSI.FileName = "cmd.exe"
+                PSI.Arguments = "/c """ & StrScript & """ " & StrArguments
+            Case ".vbs", ".js", ".wsf"
+                PSI.FileName = "cscript.exe"
+                PSI.Arguments = "//nologo """ & StrScript & """ " & StrArguments
+            Case ".ps1"
+                PSI.FileName = "powershell.exe"
+                PSI.Arguments = "-ExecutionPolicy Bypass -File """ & StrScript & """ " & StrArguments
+            Case ".sh"
+                PSI.FileName = "sh"
+                PSI.Arguments = """" & StrScript & """ " & StrArguments
+            Case ".exe", ""
+                PSI.FileName = StrScript
+                PSI.Arguments = StrArguments
+            Case Else
+                'Documents open with their own program
+                PSI.FileName = StrScript
+                PSI.UseShellExecute = True
+        End Select
+
+        If Not PSI.UseShellExecute Then
+            PSI.UseShellExecute = False
+            PSI.CreateNoWindow = True
+        End If
+        PSI.WorkingDirectory = NativePath(StrWorkingDirectory)
+
+        Try
+            WriteLineToLogFile("Starting " & PSI.FileName & " " & PSI.Arguments)
+
+            Using ProcScript As Process = Process.Start(PSI)
+                If ProcScript Is Nothing Then
+                    Return 0
+                End If
+
+                If BolUsePriority Then
+                    Try
+                        ProcScript.PriorityClass = CType([Enum].Parse(GetType(ProcessPriorityClass), StrProcessPriority), ProcessPriorityClass)
+                    Catch ex As Exception
+                        WriteLineToLogFile("Unable to set priority " & StrProcessPriority & ": " & ex.Message)
+                    End Try
+                End If
+
+                Do Until ProcScript.WaitForExit(100)
+                    Application.DoEvents()
+                Loop
+
+                WriteLineToLogFile(StrScriptPath & " exited with code " & CStr(ProcScript.ExitCode))
+
+                Return ProcScript.ExitCode
+            End Using
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to run " & StrScriptPath & ": " & ex.Message)
+
+            Return -1
+        End Try
+    End Function
+
+#End Region
+
+#Region "Forensic integrity and zip"
+
+    ''' <summary>
+    ''' Records path, size and write time of every file under the install folder and the
+    ''' temporary folder (the results folder left out) in ForensicIntegrity\Pre.txt or Post.txt.
+    ''' </summary>
+    Public Sub GenerateForensicSnapshot(ByVal StrPrePost As String)
+        Dim LstLines As New List(Of String)
+        Dim StrRoot As String
+
+        For Each StrRoot In New String() {StrRAPIERDirectory, IO.Path.GetTempPath()}
+            AddSnapshotLines(IO.Path.GetFullPath(NativePath(StrRoot)), LstLines)
+        Next
+        LstLines.Sort(StringComparer.Ordinal)
+
+        LstLines.Insert(0, "# RAPIER Forensic Integrity " & StrPrePost & "-Snapshot " & Format(Now, "yyyy-MM-dd HH:mm:ss"))
+        If StrPrePost = "Post" Then
+            LstLines.Insert(1, "# Total Module Execution Time: " & CStr(DTTotalExecutionTime) & " seconds")
+        End If
+
+        Try
+            DirectoryCreate(StrLogDirectory & "\ForensicIntegrity")
+            IO.File.WriteAllLines(StrLogDirectory & "\ForensicIntegrity\" & StrPrePost & ".txt", LstLines.ToArray())
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to write the " & StrPrePost & "-Snapshot: " & ex.Message)
+        End Try
+    End Sub
+
+    'path<TAB>size<TAB>write time (UTC) for each file below the folder
+    Private Sub AddSnapshotLines(ByVal StrDirectory As String, ByVal LstLines As List(Of String))
+        Dim StrPath As String
+
+        If String.Equals(StrDirectory.TrimEnd(IO.Path.DirectorySeparatorChar), IO.Path.GetFullPath(NativePath(StrResultsDirectory)).TrimEnd(IO.Path.DirectorySeparatorChar), StringComparison.OrdinalIgnoreCase) Then
+            Exit Sub
+        End If
+
+        Try
+            For Each StrPath In IO.Directory.GetFiles(StrDirectory)
+                Dim FI As New IO.FileInfo(StrPath)
+                LstLines.Add(StrPath & vbTab & CStr(FI.Length) & vbTab & FI.LastWriteTimeUtc.ToString("yyyy-MM-dd HH:mm:ss.fffffff"))
+            Next
+            For Each StrPath In IO.Directory.GetDirectories(StrDirectory)
+                AddSnapshotLines(StrPath, LstLines)
+            Next
+        Catch ex As Exception
+            'A folder that can't be read is left out
+        End Try
+    End Sub
+
+    ''' <summary>Writes ForensicIntegrity\Report.txt: the files added, removed and changed between Pre and Post.</summary>
+    Public Sub DiffForensicSnapshots()
+        Dim StrForensicDirectory As String = StrLogDirectory & "\ForensicIntegrity"
+        Dim DictPre As Dictionary(Of String, String) = ReadSnapshot(StrForensicDirectory & "\Pre.txt")
+        Dim DictPost As Dictionary(Of String, String) = ReadSnapshot(StrForensicDirectory & "\Post.txt")
+        Dim LstReport As New List(Of String)
+        Dim IntAdded, IntRemoved, IntChanged As Integer
+        Dim StrPath As String
+
+        LstReport.Add("RAPIER Forensic Integrity Report")
+        LstReport.Add("Total Module Execution Time: " & CStr(DTTotalExecutionTime) & " seconds")
+
+        For Each StrPath In DictPost.Keys
+            If Not DictPre.ContainsKey(StrPath) Then
+                LstReport.Add("Added: " & StrPath & vbTab & DictPost(StrPath))
+                IntAdded = IntAdded + 1
+            ElseIf DictPre(StrPath) <> DictPost(StrPath) Then
+                LstReport.Add("Changed: " & StrPath & vbTab & DictPre(StrPath) & " -> " & DictPost(StrPath))
+                IntChanged = IntChanged + 1
+            End If
+        Next
+        For Each StrPath In DictPre.Keys
+            If Not DictPost.ContainsKey(StrPath) Then
+                LstReport.Add("Removed: " & StrPath & vbTab & DictPre(StrPath))
+                IntRemoved = IntRemoved + 1
+            End If
+        Next
+
+        LstReport.Add(CStr(IntAdded) & " added, " & CStr(IntRemoved) & " removed, " & CStr(IntChanged) & " changed")
+
+        Try
+            IO.File.WriteAllLines(StrForensicDirectory & "\Report.txt", LstReport.ToArray())
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to write the Forensic Integrity report: " & ex.Message)
+        End Try
+    End Sub
+
+    'path -> "size<TAB>write time" of a snapshot file; empty when it is missing
+    Private Function ReadSnapshot(ByVal StrSnapshotFile As String) As Dictionary(Of String, String)
+        Dim DictSnapshot As New Dictionary(Of String, String)
+        Dim StrLine As String
+
+        If FileExists(StrSnapshotFile) Then
+            For Each StrLine In IO.File.ReadAllLines(StrSnapshotFile)
+                If Not StrLine.StartsWith("#") And InStr(StrLine, vbTab) > 0 Then
+                    DictSnapshot(Microsoft.VisualBasic.Left(StrLine, InStr(StrLine, vbTab) - 1)) = Mid(StrLine, InStr(StrLine, vbTab) + 1)
+                End If
+            Next
+        End If
+
+        Return DictSnapshot
+    End Function
+
+    ''' <summary>While Auto-Zip is on, zips this run's folder into StrRAPIERZipFile.</summary>
+    Public Sub GenerateZipFile()
+        If BolZIPResults = False Then
+            WriteLineToLogFile("Auto-Zip is off, results not zipped")
+            Exit Sub
+        End If
+
+        Try
+            If FileExists(StrRAPIERZipFile) Then
+                FileDelete(StrRAPIERZipFile)
+            End If
+            DirectoryCreate(ParentDirectory(StrRAPIERZipFile))
+
+            IO.Compression.ZipFile.CreateFromDirectory(NativePath(StrLogDirectory), NativePath(StrRAPIERZipFile))
+
+            WriteLineToLogFile("Results zipped to " & StrRAPIERZipFile)
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to zip results to " & StrRAPIERZipFile & ": " & ex.Message)
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Server (not available in this build: the online check reports Offline)"
+
+    Public Function TestUploadConnection(ByVal BolSetOnlineStatus As Boolean) As Boolean
+        If BolSetOnlineStatus Then
+            BolOnline = False
+        End If
+
+        WriteLineToLogFile("No update server available in this build")
+
+        Return False
+    End Function
+
+    Public Function DirectorySHA1Checksum(ByVal StrDirectory As String) As String
+        Return ""
+    End Function
+
+    Public Function HTTPDirectorySHA1ChecksumCheck(ByVal StrRelativePath As String) As String
+        Return ""
+    End Function
+
+    Public Function HTTPDirectoryListing(ByVal StrURL As String) As String()()
+        Return New String()() {}
+    End Function
+
+    Public Function HTTPFileSHA1ChecksumCheck(ByVal StrURL As String) As String
+        Return ""
+    End Function
+
+    Public Function HTTPFileMD5ChecksumCheck(ByVal StrURL As String) As String
+        Return ""
+    End Function
+
+    Public Function HTTPVersionCheck(ByVal StrURL As String) As String()
+        Return New String() {"", "", ""}
+    End Function
+
+    'True unless the server says the file is absent, so an unreachable server deletes nothing
+    Public Function HTTPFileExists(ByVal StrURL As String) As Boolean
+        Return True
+    End Function
+
+    Public Function HTTPDirectoryExists(ByVal StrURL As String) As Boolean
+        Return True
+    End Function
+
+    Public Sub UpdateFile(ByVal StrURL As String, ByVal StrLocalFile As String)
+        WriteLineToLogFile("Not updated (no update server available): " & StrLocalFile)
+    End Sub
+
+    Public Sub UpdateRAPIEREXEFile()
+        WriteLineToLogFile("Not updated (no update server available): " & StrRAPIEREXELocalFile)
+    End Sub
+
+    Public Function UploadResultsZipFile(ByVal StrZipFile As String) As Boolean
+        WriteLineToLogFile("No upload server available for " & StrZipFile)
+
+        Return False
+    End Function
+
+    Public Sub SendEmail(ByVal StrModulesIncluded As String)
+        WriteLineToLogFile("No mail server available, no e-mail sent")
+    End Sub
+
+#End Region
+
+#Region "Remote run (not available in this build)"
+
+    Public Function BuildRemoteCommandLineArguments(ByVal StrModules()() As String) As String
+        Return ""
+    End Function
+
+    Public Sub GenerateRemotePackage(ByVal StrModules()() As String, ByVal StrOptions As String)
+        WriteLineToLogFile("Remote packages are not available in this build")
+    End Sub
+
+    Public Function RunExternalApplicationWait(ByVal StrCommandLine As String, ByVal BolShowWindow As Boolean, ByVal StrText As String) As Integer
+        WriteLineToLogFile("Remote runs are not available in this build")
+
+        Return -1
+    End Function
+
+#End Region
+
+End Module
+End Namespace
