@@ -111,7 +111,7 @@ Public Class FrmMain
                     End If
                 End If
 
-                If LCase(StrAutoUpdateMode) = "full" And LCase(StrAutoUpdateMode) = "updateonly" And LCase(StrAutoUpdateMode) = "checkonly" Then
+                If LCase(StrAutoUpdateMode) = "full" Or LCase(StrAutoUpdateMode) = "updateonly" Or LCase(StrAutoUpdateMode) = "checkonly" Then
 
                     Dim StrLocalChecksum As String
                     Dim StrRemoteChecksum As String
@@ -1096,7 +1096,7 @@ Public Class FrmMain
     'Determines whether a path resolves to a location inside the given directory
     Private Function IsPathInsideDirectory(ByVal StrPath As String, ByVal StrDirectory As String) As Boolean
         Try
-            Dim StrBase As String = System.IO.Path.GetFullPath(If(String.IsNullOrEmpty(StrDirectory), "\", StrDirectory)).TrimEnd("\"c) & "\"
+            Dim StrBase As String = System.IO.Path.GetFullPath(If(String.IsNullOrEmpty(StrDirectory), "\", StrDirectory)).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar
             Dim StrFull As String = System.IO.Path.GetFullPath(StrPath)
             Return StrFull.StartsWith(StrBase, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception

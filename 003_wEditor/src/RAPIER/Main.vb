@@ -29,6 +29,12 @@ Public Module Main
     Public StrRAPIEREXERemoteURL As String = ""
     Public StrRAPIEREXELocalFile As String = ""
 
+    'Mail server and addresses of the notice sent after an upload
+    Public StrSMTPServer As String = ""
+    Public IntSMTPPort As Integer = 25
+    Public StrEmailFrom As String = ""
+    Public StrEmailTo As String = ""
+
     'Modules: one entry per module, in list order
     '(0) name, (1) script path, (2) Fast/Slow, (3) description, (4) configuration, (5) required files
     Public ArrModules As String()() = New String()() {}
@@ -64,8 +70,19 @@ Public Module Main
 
     <STAThread()>
     Public Sub Main()
+        Dim IntPackageExitCode As Integer
+
+        'A remote package (GenerateRemotePackage) unpacks itself and runs the RAPIER inside
+        If RunRemotePackage(GetType(Main).Assembly.Location, IntPackageExitCode) Then
+            Environment.Exit(IntPackageExitCode)
+        End If
+
         Call SetStartupValues(IO.Path.GetDirectoryName(GetType(Main).Assembly.Location))
         Call ReadCommandLine(Environment.GetCommandLineArgs().Skip(1).ToArray())
+
+        If InStr(Environment.CommandLine, " updated") > 0 Then
+            Call RemoveReplacedRAPIEREXEFile()
+        End If
 
         'FrmMain_Load does the rest (splash, modules, online check, silent and remote runs)
         Application.Run(New FrmMain)
@@ -88,6 +105,17 @@ Public Module Main
         StrLogDirectory = StrResultsDirectory & "\" & StrMachineNameDateTimeAtLaunch
         StrRAPIERLogFile = StrLogDirectory & "\RAPIER.log"
         StrRAPIERZipFile = StrResultsDirectory & "\" & Replace(StrMachineNameDateTimeAtLaunch, "\", "-") & ".zip"
+        StrRAPIERRemoteEXEFile = StrResultsDirectory & "\RAPIERRemote.exe"
+
+        'Server and mail settings: the appSettings of RAPIER.exe.config
+        With Configuration.ConfigurationManager.AppSettings
+            StrCurrentVersionURL = If(.Item("CurrentVersionURL"), "").TrimEnd("/"c)
+            StrUploadURL = If(.Item("UploadURL"), "")
+            StrSMTPServer = If(.Item("SMTPServer"), "")
+            IntSMTPPort = CInt(If(.Item("SMTPPort"), "25"))
+            StrEmailFrom = If(.Item("EmailFrom"), "")
+            StrEmailTo = If(.Item("EmailTo"), "")
+        End With
 
         StrProcessOwner = Environment.UserDomainName & "\" & Environment.UserName
         StrProcessPriority = "Normal"
@@ -108,7 +136,8 @@ Public Module Main
 
     ''' <summary>
     ''' Reads the switches: /nogui, /select:Fast|Slow|All, /modules:Name1,Name2, /description:text,
-    ''' /descriptionrequired, /noonlinecheck, /autoupdate:full|updateonly|checkonly.
+    ''' /descriptionrequired, /noonlinecheck, /autoupdate:full|updateonly|checkonly; on the remote side of a
+    ''' remote run also /remote, /retain:path, /forensic and /priority:name (BuildRemoteCommandLineArguments).
     ''' Switches may start with "/" or "-"; anything else (such as "updated") is left alone.
     ''' </summary>
     Public Sub ReadCommandLine(ByVal StrArguments() As String)
@@ -146,6 +175,15 @@ Public Module Main
                     BolOnlineCheck = False
                 Case "autoupdate"
                     StrAutoUpdateMode = LCase(StrValue)
+                Case "remote"
+                    BolRemoteRun = True
+                Case "retain"
+                    BolRemoteResultsRetain = True
+                    StrRemoteResultsPath = StrValue
+                Case "forensic"
+                    BolForensicIntegrityCheck = True
+                Case "priority"
+                    StrProcessPriority = StrValue
             End Select
         Next
     End Sub
@@ -684,85 +722,525 @@ Public Module Main
 
 #End Region
 
-#Region "Server (not available in this build: the online check reports Offline)"
+#Region "Server: update, upload and e-mail"
 
+    'Milliseconds the online check at start waits for the server
+    Private Const IntOnlineCheckTimeout As Integer = 5000
+
+    ''' <summary>True when the upload server answers; with BolSetOnlineStatus the answer is kept in BolOnline.</summary>
     Public Function TestUploadConnection(ByVal BolSetOnlineStatus As Boolean) As Boolean
+        Dim BolConnected As Boolean = HTTPRequest(StrUploadURL, "ping", , IntOnlineCheckTimeout) IsNot Nothing
+
         If BolSetOnlineStatus Then
-            BolOnline = False
+            BolOnline = BolConnected
         End If
 
-        WriteLineToLogFile("No update server available in this build")
-
-        Return False
+        Return BolConnected
     End Function
 
+    ''' <summary>
+    ''' SHA1 of a whole install tree, computed as the update server does: for each file below the folder (results and
+    ''' rapier.pdb left out) the line "\relative\path" (lower case) TAB its SHA1 LF; the lines in ordinal order, as UTF-8.
+    ''' </summary>
     Public Function DirectorySHA1Checksum(ByVal StrDirectory As String) As String
-        Return ""
+        Dim LstLines As New List(Of String)
+        Dim StrFolder As String = NativePath(StrDirectory).TrimEnd(IO.Path.DirectorySeparatorChar)
+        Dim StrFile As String
+
+        Try
+            For Each StrFile In IO.Directory.GetFiles(StrFolder, "*", IO.SearchOption.AllDirectories)
+                Dim StrRelative As String = StrFile.Substring(StrFolder.Length).Replace(IO.Path.DirectorySeparatorChar, "\"c).ToLowerInvariant()
+                If Not StrRelative.Contains("\results") And Not StrRelative.Contains("\rapier.pdb") Then
+                    LstLines.Add(StrRelative & vbTab & FileSHA1Checksum(StrFile) & vbLf)
+                End If
+            Next
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to compute the checksum of " & StrDirectory & ": " & ex.Message)
+            Return ""
+        End Try
+        LstLines.Sort(StringComparer.Ordinal)
+
+        Using Hash As Security.Cryptography.SHA1 = Security.Cryptography.SHA1.Create()
+            Return BitConverter.ToString(Hash.ComputeHash(Text.Encoding.UTF8.GetBytes(String.Concat(LstLines)))).Replace("-", "").ToLowerInvariant()
+        End Using
     End Function
 
+    ''' <summary>The server's DirectorySHA1Checksum of a folder of the current version, given as "\" or "\a\b".</summary>
     Public Function HTTPDirectorySHA1ChecksumCheck(ByVal StrRelativePath As String) As String
-        Return ""
+        Return If(HTTPRequest(StrCurrentVersionURL & Replace(StrRelativePath, "\", "/"), "dirsha1"), "").Trim()
     End Function
 
+    ''' <summary>A server folder's immediate children: (0) name, (1) "file" or "dir"; empty when it can't be listed.</summary>
     Public Function HTTPDirectoryListing(ByVal StrURL As String) As String()()
-        Return New String()() {}
+        Dim LstEntries As New List(Of String())
+        Dim StrLine As String
+
+        For Each StrLine In Split(If(HTTPRequest(StrURL, "list"), ""), vbLf)
+            Dim StrEntry() As String = Split(StrLine, vbTab)
+            If StrEntry.Length = 2 AndAlso StrEntry(0) <> "" And StrEntry(0) <> "." And StrEntry(0) <> ".." And InStr(StrEntry(0), "/") = 0 And InStr(StrEntry(0), "\") = 0 Then
+                LstEntries.Add(StrEntry)
+            End If
+        Next
+
+        Return LstEntries.ToArray()
     End Function
 
     Public Function HTTPFileSHA1ChecksumCheck(ByVal StrURL As String) As String
-        Return ""
+        Return If(HTTPRequest(StrURL, "sha1"), "").Trim()
     End Function
 
     Public Function HTTPFileMD5ChecksumCheck(ByVal StrURL As String) As String
-        Return ""
+        Return If(HTTPRequest(StrURL, "md5"), "").Trim()
     End Function
 
+    ''' <summary>(0) file version, (1) date in FileDate's form, (2) size; three empty values when unknown.</summary>
     Public Function HTTPVersionCheck(ByVal StrURL As String) As String()
-        Return New String() {"", "", ""}
+        Dim StrInfo() As String = Split(If(HTTPRequest(StrURL, "info"), "").Trim(), vbTab)
+
+        If StrInfo.Length <> 3 Then
+            Return New String() {"", "", ""}
+        End If
+
+        Return StrInfo
     End Function
 
-    'True unless the server says the file is absent, so an unreachable server deletes nothing
+    'False only when the server says the file is absent (or a folder), so an unreachable server deletes nothing
     Public Function HTTPFileExists(ByVal StrURL As String) As Boolean
-        Return True
+        Return HTTPExists(StrURL, "file")
     End Function
 
     Public Function HTTPDirectoryExists(ByVal StrURL As String) As Boolean
-        Return True
+        Return HTTPExists(StrURL, "dir")
     End Function
 
+    Private Function HTTPExists(ByVal StrURL As String, ByVal StrKind As String) As Boolean
+        Dim IntStatus As Integer
+        Dim StrAnswer As String = HTTPRequest(StrURL, "exists", IntStatus)
+
+        If IntStatus = 404 Then
+            Return False
+        ElseIf StrAnswer Is Nothing Then
+            Return True
+        End If
+
+        Return StrAnswer.Trim() = StrKind
+    End Function
+
+    ''' <summary>Downloads a file of the current version over StrLocalFile, creating its folder.</summary>
     Public Sub UpdateFile(ByVal StrURL As String, ByVal StrLocalFile As String)
-        WriteLineToLogFile("Not updated (no update server available): " & StrLocalFile)
+        If DownloadFile(StrURL, StrLocalFile & ".new") Then
+            ReplaceFile(StrLocalFile & ".new", StrLocalFile)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Puts the new RAPIER.exe in place of the running one and restarts RAPIER with its arguments and "updated".
+    ''' A running exe can't be deleted on Windows but can be renamed: it is left as .old for the restarted RAPIER to remove.
+    ''' </summary>
     Public Sub UpdateRAPIEREXEFile()
-        WriteLineToLogFile("Not updated (no update server available): " & StrRAPIEREXELocalFile)
+        Dim StrExe As String = GetType(Main).Assembly.Location
+        Dim StrArguments As String = ""
+        Dim StrArgument As String
+
+        If Not DownloadFile(StrRAPIEREXERemoteURL, StrRAPIEREXELocalFile & ".new") OrElse Not ReplaceFile(StrRAPIEREXELocalFile & ".new", StrRAPIEREXELocalFile) Then
+            Exit Sub
+        End If
+
+        For Each StrArgument In Environment.GetCommandLineArgs().Skip(1)
+            If StrArgument <> "updated" Then
+                StrArguments = StrArguments & QuoteCommandLineArgument(StrArgument) & " "
+            End If
+        Next
+        StrArguments = StrArguments & "updated"
+
+        Try
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                Process.Start(New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, NativeArguments(QuoteCommandLineArgument(StrExe) & " " & StrArguments)) With {.UseShellExecute = False})
+            Else
+                Process.Start(New ProcessStartInfo(StrExe, StrArguments) With {.UseShellExecute = False})
+            End If
+
+            WriteLineToLogFile("Restarting " & StrExe & " " & StrArguments)
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to restart " & StrExe & ": " & ex.Message)
+            Exit Sub
+        End Try
+
+        Call EndProgram(0)
     End Sub
 
-    Public Function UploadResultsZipFile(ByVal StrZipFile As String) As Boolean
-        WriteLineToLogFile("No upload server available for " & StrZipFile)
+    'The exe UpdateRAPIEREXEFile renamed aside; its process may still be ending
+    Private Sub RemoveReplacedRAPIEREXEFile()
+        Dim StrOldFile As String = GetType(Main).Assembly.Location & ".old"
 
-        Return False
+        For IntTry As Integer = 1 To 50
+            Try
+                If IO.File.Exists(StrOldFile) Then
+                    IO.File.Delete(StrOldFile)
+                End If
+                Exit Sub
+            Catch ex As Exception
+                Threading.Thread.Sleep(200)
+            End Try
+        Next
+    End Sub
+
+    Private Function DownloadFile(ByVal StrURL As String, ByVal StrLocalFile As String) As Boolean
+        Try
+            DirectoryCreate(ParentDirectory(StrLocalFile))
+
+            Using WC As New Net.WebClient
+                WC.DownloadFile(StrURL, StrLocalFile)
+            End Using
+
+            WriteLineToLogFile("Downloaded " & StrURL)
+
+            Return True
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to download " & StrURL & ": " & ex.Message)
+            FileDelete(StrLocalFile)
+
+            Return False
+        End Try
     End Function
 
+    Private Function ReplaceFile(ByVal StrNewFile As String, ByVal StrLocalFile As String) As Boolean
+        Try
+            If IO.File.Exists(StrLocalFile) Then
+                Try
+                    IO.File.Delete(StrLocalFile)
+                Catch ex As Exception
+                    IO.File.Move(StrLocalFile, StrLocalFile & ".old")
+                End Try
+            End If
+            IO.File.Move(StrNewFile, StrLocalFile)
+
+            Return True
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to replace " & StrLocalFile & ": " & ex.Message)
+
+            Return False
+        End Try
+    End Function
+
+    'GETs StrURL?op=StrOperation and returns the answer; Nothing when there is none or it is an error (IntStatus: HTTP status, 0 without one)
+    Private Function HTTPRequest(ByVal StrURL As String, ByVal StrOperation As String, Optional ByRef IntStatus As Integer = 0, Optional ByVal IntTimeout As Integer = 100000) As String
+        IntStatus = 0
+
+        Try
+            Dim Request As Net.HttpWebRequest = CType(Net.WebRequest.Create(StrURL & "?op=" & StrOperation), Net.HttpWebRequest)
+            Request.Timeout = IntTimeout
+
+            Using Response As Net.HttpWebResponse = CType(Request.GetResponse(), Net.HttpWebResponse)
+                IntStatus = Response.StatusCode
+                Using Reader As New IO.StreamReader(Response.GetResponseStream(), Text.Encoding.UTF8)
+                    Return Reader.ReadToEnd()
+                End Using
+            End Using
+        Catch ex As Net.WebException
+            If TypeOf ex.Response Is Net.HttpWebResponse Then
+                IntStatus = CType(ex.Response, Net.HttpWebResponse).StatusCode
+            End If
+            WriteLineToLogFile("Server request " & StrURL & "?op=" & StrOperation & " failed: " & ex.Message)
+        Catch ex As Exception
+            WriteLineToLogFile("Server request " & StrURL & "?op=" & StrOperation & " failed: " & ex.Message)
+        End Try
+
+        Return Nothing
+    End Function
+
+    'One argument quoted by the Windows rules (NativeArguments turns them into Mono's elsewhere)
+    Private Function QuoteCommandLineArgument(ByVal StrArgument As String) As String
+        StrArgument = Text.RegularExpressions.Regex.Replace(StrArgument, "(\\*)""", "$1$1\""")
+        Return """" & Text.RegularExpressions.Regex.Replace(StrArgument, "(\\+)$", "$1$1") & """"
+    End Function
+
+    'The file UploadResultsZipFile sent last, named in the notice
+    Private StrUploadedZipFile As String = ""
+
+    ''' <summary>Uploads a results zip to StrUploadURL; True when the server took it.</summary>
+    Public Function UploadResultsZipFile(ByVal StrZipFile As String) As Boolean
+        Try
+            Using WC As New Net.WebClient
+                WC.UploadFile(StrUploadURL, NativePath(StrZipFile))
+            End Using
+
+            StrUploadedZipFile = StrZipFile
+            WriteLineToLogFile("Uploaded " & StrZipFile & " to " & StrUploadURL)
+
+            Return True
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to upload " & StrZipFile & " to " & StrUploadURL & ": " & ex.Message)
+
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>Mails the notice that results were uploaded, with the modules that ran (one a line).</summary>
     Public Sub SendEmail(ByVal StrModulesIncluded As String)
-        WriteLineToLogFile("No mail server available, no e-mail sent")
+        Dim StrBody As String = "RAPIER results were uploaded." & vbNewLine _
+                                & "System: " & StrMachineNameDateTimeAtLaunch & vbNewLine _
+                                & "Description: " & StrRAPIERRunDescription & vbNewLine _
+                                & "Results file: " & StrUploadedZipFile & vbNewLine _
+                                & "Modules included:" & vbNewLine & StrModulesIncluded
+
+        Try
+            Using Client As New Net.Mail.SmtpClient(StrSMTPServer, IntSMTPPort)
+                Client.Send(StrEmailFrom, StrEmailTo, "RAPIER results uploaded from " & Environment.MachineName, StrBody)
+            End Using
+
+            WriteLineToLogFile("E-mail sent to " & StrEmailTo)
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to send e-mail to " & StrEmailTo & " through " & StrSMTPServer & ": " & ex.Message)
+        End Try
     End Sub
 
 #End Region
 
-#Region "Remote run (not available in this build)"
+#Region "Remote run"
 
+    'A remote package is RAPIER.exe followed by a zip of the install to run there, the zip's length (8 bytes) and this
+    Private Const StrRemotePackageMarker As String = "RAPIERPK"
+    'The zip entry of a remote package that holds the remote command line
+    Private Const StrRemoteOptionsEntry As String = "RemoteOptions.txt"
+
+    ''' <summary>
+    ''' The command line of the RAPIER run on the remote system (read there by ReadCommandLine): remote mode, no GUI
+    ''' unless it is to be displayed, the modules' names, the description, the results to retain and the run's
+    ''' options. It holds no password.
+    ''' </summary>
     Public Function BuildRemoteCommandLineArguments(ByVal StrModules()() As String) As String
-        Return ""
+        Dim LstArguments As New List(Of String) From {"/remote"}
+        Dim LstNames As New List(Of String)
+        Dim StrModule() As String
+
+        If BolRemoteRunInteractive = False Then
+            LstArguments.Add("/nogui")
+        End If
+
+        For Each StrModule In StrModules
+            LstNames.Add(StrModule(0))
+        Next
+        LstArguments.Add("/modules:" & Join(LstNames.ToArray(), ","))
+
+        'The description box takes several lines, a command line one
+        LstArguments.Add("/description:" & Replace(Replace(StrRAPIERRunDescription, vbCrLf, " "), vbLf, " "))
+
+        If BolRemoteResultsRetain = True And StrRemoteResultsPath <> "" Then
+            LstArguments.Add("/retain:" & StrRemoteResultsPath)
+        End If
+        If BolForensicIntegrityCheck = True Then
+            LstArguments.Add("/forensic")
+        End If
+        LstArguments.Add("/priority:" & StrProcessPriority)
+        If BolOnlineCheck = False Then
+            LstArguments.Add("/noonlinecheck")
+        End If
+
+        Return Join(LstArguments.Select(AddressOf QuoteWindowsArgument).ToArray(), " ")
     End Function
 
+    ''' <summary>
+    ''' Writes StrRAPIERRemoteEXEFile: the install's RAPIER.exe followed by a zip of RAPIER.exe and the files beside
+    ''' it, tools and the given modules' folders (under Modules), with StrOptions as the remote command line. Run,
+    ''' the package unpacks itself and runs that RAPIER (RunRemotePackage).
+    ''' </summary>
     Public Sub GenerateRemotePackage(ByVal StrModules()() As String, ByVal StrOptions As String)
-        WriteLineToLogFile("Remote packages are not available in this build")
+        Dim StrModule() As String
+        Dim StrModuleFolder As String
+
+        Try
+            Using MSZip As New IO.MemoryStream
+                Using Zip As New IO.Compression.ZipArchive(MSZip, IO.Compression.ZipArchiveMode.Create, True)
+                    AddDirectoryToZip(Zip, StrRAPIERDirectory, "", IO.SearchOption.TopDirectoryOnly)
+                    AddDirectoryToZip(Zip, StrToolsDirectory, "tools/", IO.SearchOption.AllDirectories)
+
+                    For Each StrModule In StrModules
+                        StrModuleFolder = ParentDirectory(StrModule(1))
+                        AddDirectoryToZip(Zip, StrModuleFolder, "Modules/" & Mid(StrModuleFolder, Math.Max(InStrRev(StrModuleFolder, "\"), InStrRev(StrModuleFolder, "/")) + 1) & "/", IO.SearchOption.AllDirectories)
+                    Next
+
+                    Using SWOptions As New IO.StreamWriter(Zip.CreateEntry(StrRemoteOptionsEntry).Open())
+                        SWOptions.Write(StrOptions)
+                    End Using
+                End Using
+
+                DirectoryCreate(ParentDirectory(StrRAPIERRemoteEXEFile))
+
+                Using FSPackage As IO.FileStream = IO.File.Create(NativePath(StrRAPIERRemoteEXEFile))
+                    Dim BytProgram() As Byte = IO.File.ReadAllBytes(NativePath(StrRAPIERDirectory & "\RAPIER.exe"))
+                    Dim BytMarker() As Byte = Text.Encoding.ASCII.GetBytes(StrRemotePackageMarker)
+
+                    FSPackage.Write(BytProgram, 0, BytProgram.Length)
+                    MSZip.WriteTo(FSPackage)
+                    FSPackage.Write(BitConverter.GetBytes(MSZip.Length), 0, 8)
+                    FSPackage.Write(BytMarker, 0, BytMarker.Length)
+                End Using
+            End Using
+
+            WriteLineToLogFile("RAPIER Remote package generated: " & StrRAPIERRemoteEXEFile)
+        Catch ex As Exception
+            WriteLineToLogFile("Unable to generate the RAPIER Remote package " & StrRAPIERRemoteEXEFile & ": " & ex.Message)
+        End Try
     End Sub
 
-    Public Function RunExternalApplicationWait(ByVal StrCommandLine As String, ByVal BolShowWindow As Boolean, ByVal StrText As String) As Integer
-        WriteLineToLogFile("Remote runs are not available in this build")
+    'Adds the files in a folder (or below it) to the zip, their entry names starting with StrEntryFolder
+    Private Sub AddDirectoryToZip(ByVal Zip As IO.Compression.ZipArchive, ByVal StrDirectory As String, ByVal StrEntryFolder As String, ByVal SearchOption As IO.SearchOption)
+        Dim StrBase As String = IO.Path.GetFullPath(NativePath(StrDirectory)).TrimEnd(IO.Path.DirectorySeparatorChar)
+        Dim StrFile As String
 
-        Return -1
+        If IO.Directory.Exists(StrBase) Then
+            For Each StrFile In IO.Directory.GetFiles(StrBase, "*", SearchOption)
+                IO.Compression.ZipFileExtensions.CreateEntryFromFile(Zip, StrFile, StrEntryFolder & Mid(StrFile, Len(StrBase) + 2).Replace(IO.Path.DirectorySeparatorChar, "/"c))
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' When StrProgramFile is a remote package, unpacks it into the folder of its name beside it, runs the RAPIER.exe
+    ''' there with the package's command line and waits for that run, whose exit code goes into IntExitCode.
+    ''' False, and nothing done, for any other program file.
+    ''' </summary>
+    Friend Function RunRemotePackage(ByVal StrProgramFile As String, ByRef IntExitCode As Integer) As Boolean
+        Dim BytTrailer(15) As Byte
+        Dim BytZip() As Byte
+        Dim StrUnpackDirectory As String = IO.Path.Combine(IO.Path.GetDirectoryName(StrProgramFile), IO.Path.GetFileNameWithoutExtension(StrProgramFile))
+        Dim StrOptions As String = ""
+        Dim StrFile As String
+
+        Using FSPackage As IO.FileStream = IO.File.OpenRead(StrProgramFile)
+            If FSPackage.Length < BytTrailer.Length Then
+                Return False
+            End If
+            FSPackage.Seek(-BytTrailer.Length, IO.SeekOrigin.End)
+            FSPackage.Read(BytTrailer, 0, BytTrailer.Length)
+            If Text.Encoding.ASCII.GetString(BytTrailer, 8, 8) <> StrRemotePackageMarker Then
+                Return False
+            End If
+
+            FSPackage.Seek(-BytTrailer.Length - BitConverter.ToInt64(BytTrailer, 0), IO.SeekOrigin.End)
+            BytZip = New IO.BinaryReader(FSPackage).ReadBytes(CInt(BitConverter.ToInt64(BytTrailer, 0)))
+        End Using
+
+        Using Zip As New IO.Compression.ZipArchive(New IO.MemoryStream(BytZip))
+            For Each Entry As IO.Compression.ZipArchiveEntry In Zip.Entries
+                If Entry.FullName = StrRemoteOptionsEntry Then
+                    Using SROptions As New IO.StreamReader(Entry.Open())
+                        StrOptions = SROptions.ReadToEnd()
+                    End Using
+                ElseIf Entry.Name <> "" Then
+                    StrFile = IO.Path.Combine(StrUnpackDirectory, Entry.FullName.Replace("/"c, IO.Path.DirectorySeparatorChar))
+                    IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(StrFile))
+                    IO.Compression.ZipFileExtensions.ExtractToFile(Entry, StrFile, True)
+                End If
+            Next
+        End Using
+
+        IntExitCode = RunExternalApplicationWait("""" & IO.Path.Combine(StrUnpackDirectory, "RAPIER.exe") & """ " & StrOptions, True, "")
+
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Runs a whole command line (the program, in quotes or not, then its arguments) with its window shown or not
+    ''' and waits for it while the window stays responsive. Returns its exit code, -1 when it can't be started.
+    ''' The command line may hold a password, so only the program is logged. StrText is not used.
+    ''' </summary>
+    Public Function RunExternalApplicationWait(ByVal StrCommandLine As String, ByVal BolShowWindow As Boolean, ByVal StrText As String) As Integer
+        'The program ends at its closing quote, else with ".exe" (its folder may hold blanks), else at the first blank
+        Dim IntProgramEnd As Integer = InStr(1, StrCommandLine & " ", ".exe ", CompareMethod.Text) + 3
+
+        If StrCommandLine.StartsWith("""") Then
+            IntProgramEnd = InStr(2, StrCommandLine & """", """")
+        ElseIf IntProgramEnd = 3 Then
+            IntProgramEnd = InStr(StrCommandLine & " ", " ") - 1
+        End If
+
+        Dim StrProgram As String = Replace(Microsoft.VisualBasic.Left(StrCommandLine, IntProgramEnd), """", "")
+        Dim PSI As New ProcessStartInfo(NativePath(StrProgram), NativeArguments(Mid(StrCommandLine, IntProgramEnd + 1))) With {
+            .UseShellExecute = False, .CreateNoWindow = Not BolShowWindow}
+
+        Try
+            WriteLineToLogFile("Starting " & StrProgram)
+
+            Using ProcApplication As Process = Process.Start(PSI)
+                Do Until ProcApplication.WaitForExit(100)
+                    Application.DoEvents()
+                Loop
+
+                WriteLineToLogFile(StrProgram & " exited with code " & CStr(ProcApplication.ExitCode))
+
+                Return ProcApplication.ExitCode
+            End Using
+        Catch ex As Exception
+            'The exception's message may quote the whole command line
+            WriteLineToLogFile("Unable to run " & StrProgram)
+
+            Return -1
+        End Try
+    End Function
+
+    'An argument in the form Windows programs split back: in quotes when it holds blanks or quotes
+    Private Function QuoteWindowsArgument(ByVal StrArgument As String) As String
+        If StrArgument <> "" And StrArgument.IndexOfAny(New Char() {" "c, ControlChars.Tab, """"c}) < 0 Then
+            Return StrArgument
+        End If
+
+        'Backslashes before a quote, and at the end before the closing quote, are doubled
+        StrArgument = Text.RegularExpressions.Regex.Replace(StrArgument, "(\\*)""", "$1$1\""")
+        Return """" & Text.RegularExpressions.Regex.Replace(StrArgument, "(\\+)$", "$1$1") & """"
+    End Function
+
+    ''' <summary>The arguments of a command line, split as Windows programs split them.</summary>
+    Friend Function SplitWindowsCommandLine(ByVal StrCommandLine As String) As String()
+        Dim LstArguments As New List(Of String)
+        Dim SBArgument As New Text.StringBuilder
+        Dim BolInArgument As Boolean = False
+        Dim BolInQuotes As Boolean = False
+        Dim IntBackslashes As Integer = 0
+
+        For Each ChrNext As Char In StrCommandLine & " "
+            If ChrNext = "\"c Then
+                IntBackslashes = IntBackslashes + 1
+                BolInArgument = True
+                Continue For
+            End If
+
+            If ChrNext = """"c Then
+                'Backslashes before a quote are halved; an odd one out makes the quote part of the argument
+                SBArgument.Append("\"c, IntBackslashes \ 2)
+                If IntBackslashes Mod 2 = 1 Then
+                    SBArgument.Append(""""c)
+                Else
+                    BolInQuotes = Not BolInQuotes
+                End If
+                BolInArgument = True
+            Else
+                SBArgument.Append("\"c, IntBackslashes)
+                If (ChrNext = " "c Or ChrNext = ControlChars.Tab) And Not BolInQuotes Then
+                    If BolInArgument Then
+                        LstArguments.Add(SBArgument.ToString())
+                    End If
+                    SBArgument.Clear()
+                    BolInArgument = False
+                Else
+                    SBArgument.Append(ChrNext)
+                    BolInArgument = True
+                End If
+            End If
+            IntBackslashes = 0
+        Next
+
+        Return LstArguments.ToArray()
+    End Function
+
+    'Process arguments in the platform's form: elsewhere than on Windows, Mono splits them by shell rules
+    Private Function NativeArguments(ByVal StrArguments As String) As String
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+            Return StrArguments
+        End If
+
+        Return Join(SplitWindowsCommandLine(StrArguments).Select(Function(StrArgument) """" & StrArgument.Replace("\", "\\").Replace("""", "\""") & """").ToArray(), " ")
     End Function
 
 #End Region

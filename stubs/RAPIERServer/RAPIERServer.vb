@@ -1,0 +1,242 @@
+' Stand-in for RAPIER's update/upload server (and, in MailSink.vb, for the mail server it sends its notices through).
+' The real servers can't be had; this one serves a release tree and stores uploads, on 127.0.0.1 only.
+' Every answer is computed from the files at the time of the request.
+'
+' Start:  RAPIERServer.exe <http port> <release folder> <uploads folder> <smtp port> <mail folder>
+' Prints one line once both are listening, then serves until it is ended.
+'
+' HTTP protocol (answers are UTF-8 plain text unless a file is downloaded):
+'   Settings in RAPIER:  StrCurrentVersionURL = http://127.0.0.1:<port>/current   (the release folder's root)
+'                        StrUploadURL         = http://127.0.0.1:<port>/upload
+'   A release URL is /current/<relative path>, "/" between names; spaces raw or as %20. Names are matched ignoring
+'   letter case (like the Windows server RAPIER was written for). "." and ".." are never matched.
+'   GET <file URL>                  the file's bytes (200)
+'   GET <folder URL>[?op=list]      the folder's immediate children, one line each: name<TAB>file  or  name<TAB>dir
+'   GET <URL>?op=exists             200 "file" or 200 "dir"; 404 "not found" when the server has neither
+'   GET <file URL>?op=sha1          SHA1 of the file, 40 lower-case hex digits
+'   GET <file URL>?op=md5           MD5 of the file, 32 lower-case hex digits
+'   GET <file URL>?op=info          version<TAB>date<TAB>size on one line:
+'                                   version a.b.c.d from the file's version resource ("0.0.0.0" when it has none),
+'                                   date = last write time in UTC as yyyy-MM-dd HH:mm:ss (invariant culture),
+'                                   size = bytes in plain digits
+'   GET <folder URL>?op=dirsha1     SHA1 of the whole tree below that folder, 40 lower-case hex digits:
+'                                   for each file below it (all depths), its path relative to that folder, written
+'                                   with "\" and a leading "\", lower-cased (invariant); files whose relative path
+'                                   contains "\results" or "\rapier.pdb" are left out (what an update never deletes);
+'                                   one line per file: relative path<TAB>SHA1 of the file (lower-case hex)<LF>;
+'                                   the lines sorted ordinally, joined, UTF-8 encoded, and that text's SHA1 in
+'                                   lower-case hex. No files: the SHA1 of nothing.
+'   GET <any URL>?op=ping           200 "pong" (reachability)
+'   POST /upload                    multipart/form-data (as WebClient.UploadFile sends it): the first part's file is
+'                                   stored as <uploads folder>\<its file name>
+'   PUT /upload/<name>              the body is stored as <uploads folder>\<name>
+'                                   Uploads answer 201 with the stored name; 400 when the body is not a zip file.
+'   Errors: 404 "not found" only when the path does not exist; 400 for a request that does not fit (a file op on a
+'   folder, a folder op on a file, an unknown op); 405 for /upload without POST or PUT; 500 with the error text when serving fails.
+Module RAPIERServer
+
+    Private StrReleaseFolder As String
+    Private StrUploadsFolder As String
+
+    Function Main(ByVal StrArgs() As String) As Integer
+        If StrArgs.Length <> 5 Then
+            Console.Error.WriteLine("Usage: RAPIERServer.exe <http port> <release folder> <uploads folder> <smtp port> <mail folder>")
+            Return 1
+        End If
+
+        StrReleaseFolder = Path.GetFullPath(StrArgs(1)).TrimEnd(Path.DirectorySeparatorChar)
+        StrUploadsFolder = Path.GetFullPath(StrArgs(2))
+        Directory.CreateDirectory(StrUploadsFolder)
+
+        Dim Listener As New HttpListener
+        Listener.Prefixes.Add("http://127.0.0.1:" & CInt(StrArgs(0)) & "/")
+        Listener.Start()
+
+        Dim Sink As New MailSink(CInt(StrArgs(3)), StrArgs(4))
+
+        Console.WriteLine("RAPIERServer listening on http://127.0.0.1:" & StrArgs(0) & "/ (release " & StrReleaseFolder & " at /current, uploads to " &
+                          StrUploadsFolder & ") and smtp 127.0.0.1:" & StrArgs(3) & " (mail to " & Sink.MailFolder & ")")
+
+        Do
+            ThreadPool.QueueUserWorkItem(AddressOf Serve, Listener.GetContext())
+        Loop
+    End Function
+
+    Private Sub Serve(ByVal State As Object)
+        Dim Context As HttpListenerContext = CType(State, HttpListenerContext)
+        Dim StrPath As String = Uri.UnescapeDataString(Context.Request.Url.AbsolutePath)
+        Dim StrOp As String = LCase(If(Context.Request.QueryString("op"), ""))
+
+        Try
+            If StrOp = "ping" Then
+                Answer(Context, 200, "pong")
+            ElseIf StrPath = "/upload" Or StrPath.StartsWith("/upload/") Then
+                ServeUpload(Context, Mid(StrPath, 9))
+            ElseIf StrPath = "/current" Or StrPath.StartsWith("/current/") Then
+                ServeRelease(Context, FindInRelease(Mid(StrPath, 9)), StrOp)
+            Else
+                Answer(Context, 404, "not found")
+            End If
+        Catch ex As Exception
+            Try
+                Answer(Context, 500, ex.Message)
+            Catch
+                'The client has gone
+            End Try
+        End Try
+    End Sub
+
+    Private Sub ServeRelease(ByVal Context As HttpListenerContext, ByVal StrLocal As String, ByVal StrOp As String)
+        If StrLocal Is Nothing Then
+            Answer(Context, 404, "not found")
+        ElseIf StrOp = "exists" Then
+            Answer(Context, 200, If(File.Exists(StrLocal), "file", "dir"))
+        ElseIf Directory.Exists(StrLocal) Then
+            Select Case StrOp
+                Case "", "list"
+                    Dim StrListing As New StringBuilder
+                    For Each StrEntry As String In Directory.GetFileSystemEntries(StrLocal).OrderBy(Function(S) S, StringComparer.Ordinal)
+                        StrListing.Append(Path.GetFileName(StrEntry) & vbTab & If(File.Exists(StrEntry), "file", "dir") & vbLf)
+                    Next
+                    Answer(Context, 200, StrListing.ToString())
+                Case "dirsha1"
+                    Answer(Context, 200, DirectorySHA1(StrLocal))
+                Case Else
+                    Answer(Context, 400, "not a file operation on a folder: " & StrOp)
+            End Select
+        Else
+            Select Case StrOp
+                Case ""
+                    Context.Response.ContentType = "application/octet-stream"
+                    Context.Response.ContentLength64 = New FileInfo(StrLocal).Length
+                    Using FS As FileStream = File.OpenRead(StrLocal)
+                        FS.CopyTo(Context.Response.OutputStream)
+                    End Using
+                    Context.Response.Close()
+                Case "sha1"
+                    Answer(Context, 200, FileHash(StrLocal, SHA1.Create()))
+                Case "md5"
+                    Answer(Context, 200, FileHash(StrLocal, MD5.Create()))
+                Case "info"
+                    Answer(Context, 200, FileVersion(StrLocal) & vbTab &
+                           File.GetLastWriteTimeUtc(StrLocal).ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & vbTab &
+                           CStr(New FileInfo(StrLocal).Length))
+                Case Else
+                    Answer(Context, 400, "not a folder operation on a file: " & StrOp)
+            End Select
+        End If
+    End Sub
+
+    'The release file or folder a relative URL path names, its names matched ignoring case; Nothing when there is none
+    Private Function FindInRelease(ByVal StrRelative As String) As String
+        Dim StrLocal As String = StrReleaseFolder
+
+        For Each StrName As String In StrRelative.Split(New Char() {"/"c, "\"c}, StringSplitOptions.RemoveEmptyEntries)
+            If StrName = "." Or StrName = ".." Or Not Directory.Exists(StrLocal) Then
+                Return Nothing
+            End If
+
+            Dim StrExact As String = Path.Combine(StrLocal, StrName)
+            If File.Exists(StrExact) Or Directory.Exists(StrExact) Then
+                StrLocal = StrExact
+            Else
+                StrLocal = Directory.GetFileSystemEntries(StrLocal).FirstOrDefault(
+                    Function(S) String.Equals(Path.GetFileName(S), StrName, StringComparison.OrdinalIgnoreCase))
+                If StrLocal Is Nothing Then
+                    Return Nothing
+                End If
+            End If
+        Next
+
+        Return StrLocal
+    End Function
+
+    'The whole-tree checksum described at the top of this file
+    Private Function DirectorySHA1(ByVal StrFolder As String) As String
+        Dim LstLines As New List(Of String)
+
+        For Each StrFile As String In Directory.GetFiles(StrFolder, "*", SearchOption.AllDirectories)
+            Dim StrRelative As String = StrFile.Substring(StrFolder.TrimEnd(Path.DirectorySeparatorChar).Length).Replace(Path.DirectorySeparatorChar, "\"c).ToLowerInvariant()
+            If Not StrRelative.Contains("\results") And Not StrRelative.Contains("\rapier.pdb") Then
+                LstLines.Add(StrRelative & vbTab & FileHash(StrFile, SHA1.Create()) & vbLf)
+            End If
+        Next
+        LstLines.Sort(StringComparer.Ordinal)
+
+        Return HexString(SHA1.Create().ComputeHash(Encoding.UTF8.GetBytes(String.Concat(LstLines))))
+    End Function
+
+    Private Function FileHash(ByVal StrFile As String, ByVal Hash As HashAlgorithm) As String
+        Using FS As FileStream = File.OpenRead(StrFile)
+            Return HexString(Hash.ComputeHash(FS))
+        End Using
+    End Function
+
+    Private Function HexString(ByVal BytHash() As Byte) As String
+        Return BitConverter.ToString(BytHash).Replace("-", "").ToLowerInvariant()
+    End Function
+
+    Private Function FileVersion(ByVal StrFile As String) As String
+        Try
+            With FileVersionInfo.GetVersionInfo(StrFile)
+                Return String.Format("{0}.{1}.{2}.{3}", .FileMajorPart, .FileMinorPart, .FileBuildPart, .FilePrivatePart)
+            End With
+        Catch ex As Exception
+            Return "0.0.0.0"
+        End Try
+    End Function
+
+    Private Sub ServeUpload(ByVal Context As HttpListenerContext, ByVal StrName As String)
+        Dim BytBody() As Byte
+        Dim StrContentType As String = If(Context.Request.ContentType, "")
+
+        If Context.Request.HttpMethod <> "POST" And Context.Request.HttpMethod <> "PUT" Then
+            Answer(Context, 405, "POST or PUT a zip file")
+            Exit Sub
+        End If
+
+        Using MS As New MemoryStream
+            Context.Request.InputStream.CopyTo(MS)
+            BytBody = MS.ToArray()
+        End Using
+
+        If StrContentType.StartsWith("multipart/form-data", StringComparison.OrdinalIgnoreCase) Then
+            'Latin-1 maps each byte to one character and back, so the part can be cut out as text
+            Dim Latin1 As Encoding = Encoding.GetEncoding(28591)
+            Dim StrBody As String = Latin1.GetString(BytBody)
+            Dim StrBoundary As String = "--" & Split(Mid(StrContentType, InStr(StrContentType, "boundary=") + 9), ";")(0).Trim(""""c)
+            Dim IntHeaders As Integer = StrBody.IndexOf(StrBoundary, StringComparison.Ordinal)
+            Dim IntData As Integer = StrBody.IndexOf(vbCrLf & vbCrLf, Math.Max(IntHeaders, 0), StringComparison.Ordinal) + 4
+            Dim IntEnd As Integer = If(IntHeaders < 0 Or IntData < 4, -1, StrBody.IndexOf(vbCrLf & StrBoundary, IntData, StringComparison.Ordinal))
+
+            If IntEnd < 0 Then
+                Answer(Context, 400, "no file in the form")
+                Exit Sub
+            End If
+
+            Dim MatchName As RegularExpressions.Match = RegularExpressions.Regex.Match(StrBody.Substring(IntHeaders, IntData - IntHeaders), "filename=""([^""]*)""")
+            StrName = If(MatchName.Success, MatchName.Groups(1).Value, "")
+            BytBody = Latin1.GetBytes(StrBody.Substring(IntData, IntEnd - IntData))
+        End If
+
+        StrName = Path.GetFileName(StrName.Replace("\"c, "/"c).Replace("/"c, Path.DirectorySeparatorChar))
+        If StrName = "" Or BytBody.Length < 4 OrElse Not (BytBody(0) = &H50 And BytBody(1) = &H4B) Then
+            Answer(Context, 400, "not a zip file")
+            Exit Sub
+        End If
+
+        File.WriteAllBytes(Path.Combine(StrUploadsFolder, StrName), BytBody)
+        Answer(Context, 201, StrName)
+    End Sub
+
+    Private Sub Answer(ByVal Context As HttpListenerContext, ByVal IntStatus As Integer, ByVal StrText As String)
+        Dim BytText() As Byte = Encoding.UTF8.GetBytes(StrText)
+
+        Context.Response.StatusCode = IntStatus
+        Context.Response.ContentType = "text/plain; charset=utf-8"
+        Context.Response.ContentLength64 = BytText.Length
+        Context.Response.OutputStream.Write(BytText, 0, BytText.Length)
+        Context.Response.Close()
+    End Sub
+
+End Module

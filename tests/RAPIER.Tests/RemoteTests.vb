@@ -1,0 +1,134 @@
+Imports System.IO
+
+''' <summary>The remote run: the dialog, the package that RemoteExec (the stand-in) runs, and the remote command line.</summary>
+Public Class RemoteTests
+
+    <Fact>
+    Public Sub RemoteRun_RunsTheTickedModulesRemotelyRetainsTheirResultsAndLogsNoPassword()
+        Dim Install As TestInstall = NewRemoteInstall()
+        Install.AddModule("Quick", "Fast", "echo quick > quick.txt")
+        Install.AddModule("Thorough", "Slow", "echo thorough > thorough.txt")
+        Install.AddModule("Rare", "Other", "echo rare > rare.txt")
+        Dim StrRetain As String = Path.Combine(Install.Folder, "retained results")
+        StrSelectMode = "Slow"
+        StrRAPIERRunDescription = "Remote audit"
+
+        Dim User As UserSession = UserSession.Run(
+            Sub(Session)
+                Dim Main As FrmMain = Session.StartMainForm()
+                Session.OnTick = Sub() FillRemoteAuth("audited-host", "S3cret pw!", StrRetain)
+                Main.CbRemote.Checked = True
+                Main.BtnRun.PerformClick()
+            End Sub)
+
+        Assert.StartsWith("RAPIER Run Complete: Remote RAPIER Run has completed", User.DialogsText())
+        Assert.Matches("Remote RAPIER Run has completed\s+Total Module Execution Time: \d+ seconds", Install.Log())
+        Assert.Contains("Remote Password contained 10 characters.", Install.Log())
+        Assert.DoesNotContain("S3cret pw!", Install.Log())
+
+        'The remote system's results, copied there by the RAPIER the package ran
+        Assert.Equal("quick", File.ReadAllText(Directory.GetFiles(StrRetain, "quick.txt", SearchOption.AllDirectories).Single()).Trim())
+        Assert.Single(Directory.GetFiles(StrRetain, "thorough.txt", SearchOption.AllDirectories))
+        Assert.Empty(Directory.GetFiles(StrRetain, "rare.txt", SearchOption.AllDirectories))
+        Dim StrRemoteLog As String = File.ReadAllText(Directory.GetFiles(StrRetain, "RAPIER.log", SearchOption.AllDirectories).Single())
+        Assert.Contains("RAPIER Run Description: Remote audit", StrRemoteLog)
+        Assert.Contains("RAPIER GUI Disabled", StrRemoteLog)
+    End Sub
+
+    <Fact>
+    Public Sub RemoteAuth_AnEmptyFieldAsksAgainAndCancelStopsTheRemoteRun()
+        Dim Install As TestInstall = NewRemoteInstall()
+        Install.AddModule("Quick", "Fast")
+        StrSelectMode = "Fast"
+        Dim IntShown As Integer = 0
+
+        Dim User As UserSession = UserSession.Run(
+            Sub(Session)
+                Dim Main As FrmMain = Session.StartMainForm()
+                Session.OnTick = Sub()
+                                     For Each Auth As FrmRemoteAuth In Application.OpenForms.OfType(Of FrmRemoteAuth).Where(Function(F) F.Visible).ToList()
+                                         IntShown = IntShown + 1
+                                         If IntShown = 1 Then
+                                             Auth.TbRemotePassword.Text = "pw"
+                                             Auth.OK_Button.PerformClick()
+                                         Else
+                                             Auth.Cancel_Button.PerformClick()
+                                         End If
+                                     Next
+                                 End Sub
+                Main.CbRemote.Checked = True
+                Main.BtnRun.PerformClick()
+            End Sub)
+
+        Assert.Equal(2, IntShown)
+        Assert.StartsWith("RAPIER Remote Authentication Error: All three fields are required.", Assert.Single(User.Dialogs))
+        Assert.Contains("Remote RAPIER Run canceled", Install.Log())
+        Assert.False(File.Exists(StrRAPIERRemoteEXEFile.Replace("\"c, Path.DirectorySeparatorChar)))
+    End Sub
+
+    <Theory>
+    <InlineData(False, True, "Line one" & vbCrLf & "line ""two"" \", "C:\Remote Results\")>
+    <InlineData(True, False, "", "")>
+    Public Sub RemoteCommandLine_ReadBackOnTheRemoteSideGivesTheSameRun(ByVal BolInteractive As Boolean, ByVal BolRetain As Boolean, ByVal StrDescription As String, ByVal StrRetain As String)
+        Dim Install As New TestInstall
+        BolRemoteRunInteractive = BolInteractive
+        BolRemoteResultsRetain = BolRetain
+        StrRemoteResultsPath = StrRetain
+        StrRAPIERRunDescription = StrDescription
+        BolForensicIntegrityCheck = BolRetain
+        StrProcessPriority = "BelowNormal"
+        StrRemotePassword = "never sent"
+
+        Dim StrArguments As String = BuildRemoteCommandLineArguments({New String() {"Quick", "x\run.sh"}, New String() {"Thorough check", "y\run.sh"}})
+
+        Assert.DoesNotContain("never sent", StrArguments)
+        SetStartupValues(Install.Folder)
+        BolRemoteResultsRetain = False
+        StrRemoteResultsPath = ""
+        ReadCommandLine(SplitWindowsCommandLine(StrArguments))
+
+        Assert.True(BolRemoteRun)
+        Assert.Equal(BolInteractive, BolEnableGUI)
+        Assert.Equal({"Quick", "Thorough check"}, ArrModulesIncludedList)
+        Assert.Equal(StrDescription.Replace(vbCrLf, " "), StrRAPIERRunDescription)
+        Assert.Equal(BolRetain, BolRemoteResultsRetain)
+        Assert.Equal(StrRetain, StrRemoteResultsPath)
+        Assert.Equal(BolRetain, BolForensicIntegrityCheck)
+        Assert.Equal("BelowNormal", StrProcessPriority)
+        Assert.False(BolOnlineCheck)
+    End Sub
+
+    'An install holding the built program, with the RemoteExec stand-in in its tools folder and a folder for the remote systems
+    Private Shared Function NewRemoteInstall() As TestInstall
+        Dim Install As New TestInstall
+        Directory.CreateDirectory(Path.Combine(Install.Folder, "tools"))
+        For Each StrFile As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+            Select Case Path.GetFileName(StrFile)
+                Case "RAPIER.exe", "System.Buffers.dll", "System.Memory.dll", "System.Numerics.Vectors.dll", "System.Resources.Extensions.dll", "System.Runtime.CompilerServices.Unsafe.dll"
+                    File.Copy(StrFile, Path.Combine(Install.Folder, Path.GetFileName(StrFile)))
+                Case "RemoteExec.exe"
+                    File.Copy(StrFile, Path.Combine(Install.Folder, "tools", "RemoteExec.exe"))
+            End Select
+        Next
+        Environment.SetEnvironmentVariable("REMOTEEXEC_ROOT", Path.Combine(Install.Folder, "remote systems"))
+
+        StrRemoteSystemName = ""
+        StrRemoteUserName = ""
+        StrRemotePassword = ""
+        BolRemoteRunInteractive = False
+        BolRemoteResultsRetain = False
+        StrRemoteResultsPath = ""
+        Return Install
+    End Function
+
+    'Fills in the remote dialog, ticks Retain Results and presses OK
+    Private Shared Sub FillRemoteAuth(ByVal StrSystem As String, ByVal StrPassword As String, ByVal StrRetain As String)
+        For Each Auth As FrmRemoteAuth In Application.OpenForms.OfType(Of FrmRemoteAuth).Where(Function(F) F.Visible).ToList()
+            Auth.TbRemoteSystemName.Text = StrSystem
+            Auth.TbRemotePassword.Text = StrPassword
+            Auth.CbRemoteResultsRetain.Checked = True
+            Auth.TbRemoteResultsPath.Text = StrRetain
+            Auth.OK_Button.PerformClick()
+        Next
+    End Sub
+End Class
