@@ -6,7 +6,7 @@ using System;
 /// </summary>
 public class Finder
 {
-   bool IsRegex = false;
+   bool IsRegex { get { return UseRegularexp; } }
    System.Text.RegularExpressions.RegexOptions _regexoption=System.Text.RegularExpressions.RegexOptions.IgnoreCase;
    FindResultCollection findResultCollection = new FindResultCollection();
    FindMode FindMode = FindMode.START;
@@ -173,7 +173,7 @@ public class Finder
      
        try
        {
-           System.Text.RegularExpressions.Regex rx =  new System.Text.RegularExpressions.Regex(input, _regexoption);
+           System.Text.RegularExpressions.Regex rx =  new System.Text.RegularExpressions.Regex(input, IgnoreCase ? _regexoption : System.Text.RegularExpressions.RegexOptions.None);
            return rx;
        }
        catch (Exception )
@@ -210,11 +210,13 @@ public class Finder
            if (match.Value.Length > 0)
            {
                findResultCollection.Add(new FindResult(match));
+               SearchCount++;
                if (match.Groups.Count > 1)
                {
                    for (int i = 1; i < match.Groups.Count; i++)
                    {
                        findResultCollection.Add(new FindResult(match.Groups[i]));
+                       SearchCount++;
                        int capturecnt = match.Groups[i].Captures.Count;
                        // Captures are added only when a group captured more than once, since a
                        // single capture spans the same range as its group.
@@ -223,6 +225,7 @@ public class Finder
                            for (int j = 0; j < capturecnt; j++)
                            {
                                findResultCollection.Add(new FindResult(match.Groups[i].Captures[j]));
+                               SearchCount++;
                            }
                        }
                    }
@@ -267,7 +270,7 @@ public class Finder
                    // Counting happens in the match evaluator because Regex.Replace returns only
                    // the new text.
                    editor.Text = System.Text.RegularExpressions.Regex.Replace(editor.Text, 
-                                                _tfind,
+                                                System.Text.RegularExpressions.Regex.Escape(_tfind),
                        match=>{
                            matchCount++;
                            return match.Result(_trepla);
@@ -288,7 +291,7 @@ public class Finder
         System.Text.RegularExpressions.Regex rx = CompileRegEx(_tfind);
         if (rx == null) return 0;
 
-        editor.Text = System.Text.RegularExpressions.Regex.Replace(editor.Text, _trepla,  match => {
+        editor.Text = rx.Replace(editor.Text, match => {
             matchCount++;
             return match.Result(_trepla);
 

@@ -18,7 +18,6 @@ using ScintillaNET;
 using wEditor.Extended;
 using wEditor.Properties;
 using Image = System.Drawing.Image;
-using Sharpen;
 using wEditor;
 
 namespace wEditor
@@ -49,9 +48,7 @@ namespace wEditor
 						// of the input is dropped from the output.
 						break;
 					}
-					// Skips the three characters after the '>' as well, so up to two characters of
-					// following text are dropped together with the declaration or comment.
-					i += 3;
+					i += 1;
 
 				}
 				else if (input.Substring(i, 1).Equals("<"))
@@ -267,8 +264,8 @@ namespace wEditor
 		}
 		private void BeaHTML()
 		{
-			TEXTMODE mode = editor.SelectedText == ""? TEXTMODE.ALL : TEXTMODE.SELECTED;
-			string text = mode == TEXTMODE.ALL ? editor.Text : editor.SelectedText;
+			TEXTMODE mode = editor.SelectedText == ""? TEXTMODE.FULLTEXT : TEXTMODE.SELECTED;
+			string text = mode == TEXTMODE.FULLTEXT ? editor.Text : editor.SelectedText;
 			HtmlFormatter formatter = new HtmlFormatter();
 
 			StringWriter sw = new StringWriter();
@@ -292,9 +289,9 @@ namespace wEditor
 		}
 		/// <summary>
 		/// NOTHING means the editor could not be reached; callers such as Action treat that the
-		/// same as ALL.
+		/// same as FULLTEXT.
 		/// </summary>
-		private TEXTMODE Mode { get { try { return editor.SelectedText == "" ? TEXTMODE.ALL : TEXTMODE.SELECTED; } catch (Exception) { return TEXTMODE.NOTHING; } } }
+		private TEXTMODE Mode { get { try { return editor.SelectedText == "" ? TEXTMODE.FULLTEXT : TEXTMODE.SELECTED; } catch (Exception) { return TEXTMODE.NOTHING; } } }
 		private void Action(string target)
 		{
 			// A null or empty result is ignored, so a failed transform never wipes the document.
@@ -363,10 +360,9 @@ namespace wEditor
 			foreach (var item in editor.Lines)
 			{
 				//PHP TAG
-				if (item.Text.Contains("<?php"))
+				if (item.Text.Contains("<?php") && item.Index > 0)
 				{
-					// Copies the indentation of the line above; a "<?php" on the very first line
-					// would index line -1.
+					// Copies the indentation of the line above.
 					int prevINDENT = editor.Lines[item.Index - 1].Indentation;
 					item.Indentation = prevINDENT;
 				}
@@ -697,7 +693,7 @@ namespace wEditor
 
 			foreach (Line item in editor.Lines)
 			{
-				if (item.Text.Contains("<?php"))
+				if (item.Text.Contains("<?php") || item.Text.Contains("?>"))
 				{
 					if (item.Text.Contains("<?php"))
 					{
@@ -753,8 +749,8 @@ namespace wEditor
 					// String and verbatim-string matches are returned unchanged. Their
 					// alternatives are listed so that comment markers inside quotes are not
 					// treated as comments.
-					if (me.Value.StartsWith("/*", StringComparison.CurrentCultureIgnoreCase) || me.Value.StartsWith("//", StringComparison.CurrentCultureIgnoreCase))
-						return me.Value.StartsWith("//", StringComparison.CurrentCultureIgnoreCase) ? Environment.NewLine : "";
+					if (me.Value.StartsWith("/*", StringComparison.CurrentCultureIgnoreCase) || me.Value.StartsWith(" //", StringComparison.CurrentCultureIgnoreCase))
+						return me.Value.StartsWith(" //", StringComparison.CurrentCultureIgnoreCase) ? Environment.NewLine : "";
 					else
 						return me.Value;
 				}, RegexOptions.Singleline);
@@ -1059,7 +1055,7 @@ namespace wEditor
 		}
 		private void OpenBrowser_Click(object sender, EventArgs e)
 		{
-			System.Diagnostics.Process.Start("https://editor-site.example/?start");
+			System.Diagnostics.Process.Start(Settings.Default.updateurl + "?start");
 		}
 
 		private void ToolStripButton1_Click_2(object sender, EventArgs e)
@@ -1100,10 +1096,8 @@ namespace wEditor
 			g.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality;
 			//This property controls the rendering quality of an image that is drawn after scaling.
 			g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic;
-			Rectangle rectangle = PanelEditor.Bounds;
-			// The capture uses PanelEditor.Bounds relative to its parent as screen coordinates,
-			// moved down by 30 pixels.
-			g.CopyFromScreen(rectangle.Left, rectangle.Top + 30, 0, 0, rectangle.Size);
+			Rectangle rectangle = PanelEditor.RectangleToScreen(PanelEditor.ClientRectangle);
+			g.CopyFromScreen(rectangle.Left, rectangle.Top, 0, 0, rectangle.Size);
 			g.DrawString("Rapier Editor", new System.Drawing.Font("Arial", 16), new SolidBrush(Color.DarkCyan), new System.Drawing.PointF(30, 20));
 			// A JPEG codec is found with the same GUID comparison as in GetEncoder.
 			ImageCodecInfo jpgEncoder = ImageCodecInfo.GetImageDecoders().First(c => c.FormatID == System.Drawing.Imaging.ImageFormat.Jpeg.Guid);

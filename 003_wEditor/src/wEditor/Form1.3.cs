@@ -102,7 +102,7 @@ namespace wEditor
 
         private void EU_Click(object sender, EventArgs e)
         {
-            htmlEditor1.Exec(HtmlAction.unlink);
+            htmlEditor1.Exec(HtmlAction.undo);
         }
 
         private void ER_Click(object sender, EventArgs e)
@@ -883,8 +883,9 @@ namespace wEditor
         {
             if (!UpdateCodes.Enabled && !UpdateViews.Enabled)
             {
-                // A handler is added every time this runs. The Tick method stops the timer after
-                // it first runs, so each start produces one visible sync.
+                // The Tick method stops the timer after it first runs, so each start produces one
+                // visible sync.
+                UpdateCodes.Tick -= new EventHandler(UpdateCodes_Tick);
                 UpdateCodes.Tick += new EventHandler(UpdateCodes_Tick);
                 UpdateCodes.Interval = 800; // in miliseconds
                 UpdateCodes.Start();
@@ -909,6 +910,7 @@ namespace wEditor
           
             if(!UpdateViews.Enabled && ! UpdateCodes.Enabled)
             {
+                UpdateViews.Tick -= new EventHandler(UpdateViews_Tick);
                 UpdateViews.Tick += new EventHandler(UpdateViews_Tick);
                 UpdateViews.Interval = 600; // in miliseconds
                 UpdateViews.Start();
@@ -935,6 +937,7 @@ namespace wEditor
         {
             if (editor.Focused && !html_editor)
             {
+                xReSync(html_editor);
             }
         }
         private void xReSync(bool html_editor)

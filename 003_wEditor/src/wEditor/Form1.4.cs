@@ -317,6 +317,7 @@ namespace wEditor
 		private void toolStripButton7_Click(object sender, EventArgs e)
 		{
 			splitContainer4.Panel2Collapsed = !splitContainer4.Panel2Collapsed;
+			splitContainer7.Panel2Collapsed = false;
 		}
 
 		private void textBCMD_KeyPress(object sender, KeyPressEventArgs e)
@@ -349,13 +350,7 @@ namespace wEditor
 					// The old tab is replaced by a new TsFile for the saved path, which becomes
 					// inEdit and gets the same handlers as other tabs.
 					FileToolStrip.Items.Remove(inEdit);
-					var nf = new Extended.TsFile(dlg.FileName, false, "", "New document.html", 0, "", "", "", "");
-					inEdit = nf;
-					AddToRecentList(nf);
-					nf.Click += File_Click;
-					nf.MouseDown += File_MouseDown;
-					FileToolStrip.Items.Add(nf);
-					InEditSet();
+					OpenTab(new Extended.TsFile(dlg.FileName, false, "", "New document.html", 0, "", "", "", ""));
 				}
 
 			}
@@ -389,8 +384,9 @@ namespace wEditor
 		private void toolStripButton9_Click(object sender, EventArgs e)
 		{
 			string n = "new_file.php";
-			if (TXTUTILS.PromptText("Please insert filename", n, ref n) == DialogResult.OK)
+			if (TXTUTILS.PromptText("Please insert filename", n, out n) == DialogResult.OK)
 			{
+				ProjectViewer.AddNEW(n);
 			}
 		}
 

@@ -9,7 +9,6 @@ using System.Windows.Forms;
 using System.Xml;
 using wEditor.Properties;
 using wEditor.Utils;
-using FastColoredTextBoxNS;
 using MySql.Data.MySqlClient;
 using Microsoft.CSharp.RuntimeBinder;
 using wEditor;
@@ -205,7 +204,7 @@ namespace wEditor
 
             public static string F48 = "<div class=\"col-md-4\">&nbsp;</div><div class=\"col-md-8\">&nbsp;</div>";
 
-            public static string F86 = "<div class=\"col-md-8\">&nbsp;</div><div class=\"col-md-4\">&nbsp;</div>";
+            public static string F84 = "<div class=\"col-md-8\">&nbsp;</div><div class=\"col-md-4\">&nbsp;</div>";
 
             public static string F3333 = "<div class=\"col-md-3\">&nbsp;</div><div class=\"col-md-3\">&nbsp;</div><div class=\"col-md-3\">&nbsp;</div><div class=\"col-md-3\">&nbsp;</div>";
 
@@ -226,10 +225,6 @@ namespace wEditor
             public static string textH5 = "<h5>&nbsp;</h5>";
 
             public static string textH6 = "<h6>&nbsp;</h6>";
-
-            public static string textDiv = "<DIV>&nbsp;</DIV>";
-
-            public static string textLINK = "<A href=\"\">&nbsp;</A>";
 
             public static string textHR = "<hr>";
 
@@ -386,18 +381,19 @@ namespace wEditor
 
             private static void Recent_itmClick(object sender, EventArgs e)
             {
+                RecentItem item = (RecentItem)sender;
+                (item.OwnerItem.Owner.FindForm() as Form1).OpenFileCMD(item.GetPath());
             }
         }
 
         /// <summary>
-        /// Pairs a DOWORK command with its argument. Both are stored in private properties that
-        /// nothing else in this class reads.
+        /// Pairs a DOWORK command with its argument (a queued job, or a finished job's result).
         /// </summary>
         private class WorkerKommand
         {
-            private DOWORK cmd { get; set; }
+            internal DOWORK cmd { get; set; }
 
-            private object arg { get; set; }
+            internal object arg { get; set; }
 
             public WorkerKommand(DOWORK cmd, object arg)
             {

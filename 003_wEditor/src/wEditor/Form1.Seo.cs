@@ -1,7 +1,6 @@
 using System.Collections.Generic;
 using System.Windows.Forms;
 using Microsoft.CSharp.RuntimeBinder;
-using FastColoredTextBoxNS;
 using wEditor.Utils;
 
 namespace wEditor

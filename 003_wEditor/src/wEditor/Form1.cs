@@ -42,7 +42,7 @@ namespace wEditor
         private List<string> AllowedFiles = new List<string>();
         private List<string> QueeCommand = new List<string>();
         private List<string> HtmlTAG = new List<string>();
-        private FileView2 fileView;               
+        private FolderView fileView;               
         private bool DraggingFromGrid = false;
         private Point DraggingStartPoint = new Point();
         private FolderView ProjectViewer;
@@ -67,7 +67,6 @@ namespace wEditor
         private List<string> RecentOp = new List<string>();
         int ntodownload = 0;
         private bool Need4Update=true;
-        private Hashing HashTable;
         private wEditor.Extended.dbHelper dbHelper;
         private System.Windows.Forms.Timer ScreenShotTimer;
         private string ServerMessage = string.Empty;
@@ -369,7 +368,7 @@ namespace wEditor
             listServer.EnabledChanged += new EventHandler(ListServer_EnabledChanged);
             listServer.MouseDown += new MouseEventHandler(this.ListServer_MouseDown1);
             listServer.KeyDown += new KeyEventHandler(ListServer_KeyDown);          
-            fileView = new FileView2();
+            fileView = new FolderView();
             panel1FILE.Controls.Add(fileView);
             // Reads the saved composer visibility before the file view is shown, so the split
             // layout is settled before first paint.
@@ -451,8 +450,7 @@ namespace wEditor
                     this.HtmlTAG.Add(line.Trim());
                 }
             }
-            // nPlug starts at zero and the loop below never changes it, so the plugin drop-down is
-            // removed from the menu strip on every run.
+            // The plugin drop-down is removed from the menu strip when no plugin gave a menu.
             int nPlug = 0;
             if (Directory.Exists(Application.StartupPath + "//plugins"))
             {
@@ -480,6 +478,8 @@ namespace wEditor
                             nbtn9.Click += new EventHandler(Olew_Click);
                             btn9.DropDown.Items.Add(nbtn9);
                         }
+                        PlugTools.DropDownItems.Add(btn9);
+                        nPlug++;
                     }
                     catch (Exception ex)
                     {

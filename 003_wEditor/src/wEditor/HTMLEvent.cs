@@ -2,6 +2,7 @@ namespace wEditor {
     using mshtml;
     using System;
     using System.ComponentModel;
+    using Event = wEditor.HtmlClass.HTEnum.Event;
     
     
     public class HTMLEvent {

@@ -1,7 +1,6 @@
 using System.Windows.Forms;
 using wEditor.Properties;
 using wEditor.Utils;
-using FastColoredTextBoxNS;
 
 namespace wEditor
 {

@@ -44,8 +44,9 @@ namespace wEditor.Extended
                 string test = client.Test();
                 if (test != "")
                 {
-                    // Only a reply containing "150" counts as success and enables the add button.
-                    if (test.Contains("150"))
+                    // A listing that starts (reply 150, or 125 when the data connection is
+                    // already open) counts as success and enables the add button.
+                    if (test.Contains("150") || test.Contains("125"))
                     {
                         OkAddFtp.Enabled = true;
                         CheckFtp.Enabled = false;

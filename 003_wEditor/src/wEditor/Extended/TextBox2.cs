@@ -13,6 +13,9 @@ namespace wEditor.Extended
         private static extern int ReleaseDC(IntPtr hWnd, IntPtr hDC);
         [DllImport("user32.dll", CharSet = CharSet.Auto)]
         private static extern bool RedrawWindow(IntPtr hWnd, IntPtr lprc, IntPtr hrgn, uint flags);
+        // The frame is painted through user32, which only Windows has; elsewhere the text box
+        // keeps its own frame.
+        private static readonly bool windows = Environment.OSVersion.Platform == PlatformID.Win32NT;
         #region $Color variables$
         private Color StartColor { get { return borderColor; } }
         public Color BorderColor
@@ -23,7 +26,7 @@ namespace wEditor.Extended
                 this.borderColor = value;
                 // Invalidates the window including its non-client frame and repaints at once, so
                 // the new border colour shows immediately.
-                RedrawWindow(this.Handle, IntPtr.Zero, IntPtr.Zero, 0x0001 | 0x0100 | 0x0400);
+                if (windows) RedrawWindow(this.Handle, IntPtr.Zero, IntPtr.Zero, 0x0001 | 0x0100 | 0x0400);
             }
         }
         Color borderColor = Color.Black;
@@ -50,7 +53,7 @@ namespace wEditor.Extended
             base.WndProc(ref m);
             // 0x0085 is WM_NCPAINT. The border is drawn after the base frame paint so it lies on
             // top, and only for Fixed3D borders.
-            if (m.Msg == 0x0085
+            if (windows && m.Msg == 0x0085
                 && BorderColor != Color.Transparent
                     && this.BorderStyle == BorderStyle.Fixed3D)
                 if (BorderColor != Color.Transparent)
@@ -69,7 +72,7 @@ namespace wEditor.Extended
         {
             base.OnSizeChanged(e);
             // The frame is repainted on resize so the custom border follows the new size.
-            RedrawWindow(this.Handle, IntPtr.Zero, IntPtr.Zero, 0x0001 | 0x0100 | 0x0400);
+            if (windows) RedrawWindow(this.Handle, IntPtr.Zero, IntPtr.Zero, 0x0001 | 0x0100 | 0x0400);
         }
 
     }

@@ -454,7 +454,7 @@ namespace wEditor.Extended
 
                 Database.SqlResult rs = new Database.SqlResult();
                 var charset = (dbListTables1.SelectedItem as ListItem).CHARSET;
-                Database.QUERY("SELECT * FROM `" + Database.tbSelected , Database.Mode.multi, out rs,CurrentServer,"");
+                Database.QUERY("SELECT * FROM `" + Database.tbSelected + "`", Database.Mode.multi, out rs,CurrentServer,"");
 
 
                 foreach (object[] p in rs.rows)

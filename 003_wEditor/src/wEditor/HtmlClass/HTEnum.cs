@@ -1,6 +1,6 @@
 namespace wEditor.HtmlClass
 {
-    class HTEnum
+    public class HTEnum
     {
         public enum Caps
         {
