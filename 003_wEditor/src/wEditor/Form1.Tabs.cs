@@ -117,7 +117,7 @@ namespace wEditor
         }
 
         /// <summary>
-        /// For a changed tab asks whether to save it: Yes saves (a tab with no local file is
+        /// For a changed tab asks whether to save it: Yes saves as Save does (a new or web tab is
         /// written where a file dialog says), No drops the changes. False means Cancel.
         /// </summary>
         private bool AskSave(TsFile tab)
@@ -127,6 +127,8 @@ namespace wEditor
             if (answer == DialogResult.Yes)
             {
                 if (tab.Filemode == TsFile.eFileMode.LOCAL) tab.Save();
+                else if (tab.Filemode == TsFile.eFileMode.DATABASE) SaveCELL(tab);
+                else if (tab.Filemode == TsFile.eFileMode.REMOTE) SaveRemote(tab);
                 else
                 {
                     SaveFileDialog dlg = new SaveFileDialog();
