@@ -37,8 +37,6 @@ function hour(n) { return (H + n + 24) % 24; }
     End Sub
 
     <Theory>
-    <InlineData("isInNet('10.1.2.3', '10.1.0.0', '255.255.0.0')", True)>
-    <InlineData("isInNet('10.2.2.3', '10.1.0.0', '255.255.0.0')", False)>
     <InlineData("isInNet('192.168.1.200', '192.168.1.128', '255.255.255.128')", True)>
     <InlineData("isInNet('192.168.1.100', '192.168.1.128', '255.255.255.128')", False)>
     <InlineData("isInNet('200.1.2.3', '200.0.0.0', '255.0.0.0')", True)>

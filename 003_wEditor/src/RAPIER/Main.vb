@@ -848,14 +848,14 @@ Public Module Main
 
         For Each StrArgument In Environment.GetCommandLineArgs().Skip(1)
             If StrArgument <> "updated" Then
-                StrArguments = StrArguments & QuoteCommandLineArgument(StrArgument) & " "
+                StrArguments = StrArguments & QuoteWindowsArgument(StrArgument) & " "
             End If
         Next
         StrArguments = StrArguments & "updated"
 
         Try
             If Type.GetType("Mono.Runtime") IsNot Nothing Then
-                Process.Start(New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, NativeArguments(QuoteCommandLineArgument(StrExe) & " " & StrArguments)) With {.UseShellExecute = False})
+                Process.Start(New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, NativeArguments(QuoteWindowsArgument(StrExe) & " " & StrArguments)) With {.UseShellExecute = False})
             Else
                 Process.Start(New ProcessStartInfo(StrExe, StrArguments) With {.UseShellExecute = False})
             End If
@@ -947,12 +947,6 @@ Public Module Main
         End Try
 
         Return Nothing
-    End Function
-
-    'One argument quoted by the Windows rules (NativeArguments turns them into Mono's elsewhere)
-    Private Function QuoteCommandLineArgument(ByVal StrArgument As String) As String
-        StrArgument = Text.RegularExpressions.Regex.Replace(StrArgument, "(\\*)""", "$1$1\""")
-        Return """" & Text.RegularExpressions.Regex.Replace(StrArgument, "(\\+)$", "$1$1") & """"
     End Function
 
     'The file UploadResultsZipFile sent last, named in the notice

@@ -350,7 +350,13 @@ namespace wEditor
 					// The old tab is replaced by a new TsFile for the saved path, which becomes
 					// inEdit and gets the same handlers as other tabs.
 					FileToolStrip.Items.Remove(inEdit);
-					OpenTab(new Extended.TsFile(dlg.FileName, false, "", "New document.html", 0, "", "", "", ""));
+					var nf = new Extended.TsFile(dlg.FileName, false, "", "New document.html", 0, "", "", "", "");
+					inEdit = nf;
+					AddToRecentList(nf);
+					nf.Click += File_Click;
+					nf.MouseDown += File_MouseDown;
+					FileToolStrip.Items.Add(nf);
+					InEditSet();
 				}
 
 			}

@@ -8,9 +8,8 @@ using wEditor.Extended;
 namespace wEditor
 {
     /// <summary>
-    /// Handlers and helpers whose behaviour belongs to the FTP, snippet, database, composer,
-    /// drawing and update features. They are declared here so the form builds; each feature
-    /// fills its own.
+    /// The comment pass between StripComments and RemoveSGMLComments, the hex converter, and the
+    /// designer's splitter handler, which has nothing to do.
     /// </summary>
     public partial class Form1 : Form
     {
