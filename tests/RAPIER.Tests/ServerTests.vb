@@ -120,7 +120,7 @@ Public Class ServerTests
             End Using
 
             Dim StrLog As String = Server.WaitForLog("Version has been verified current")
-            Assert.Matches("Restarting .*RAPIER\.exe ""/nogui"" ""/autoupdate:checkonly"" updated", StrLog)
+            Assert.Matches("Restarting .*RAPIER\.exe /nogui /autoupdate:checkonly updated", StrLog)
             Assert.Equal(File.ReadAllBytes(Path.Combine(Server.Release, "RAPIER.exe")), File.ReadAllBytes(Path.Combine(Install.Folder, "RAPIER.exe")))
             Assert.Equal("echo newer" & vbLf, File.ReadAllText(Path.Combine(Install.Folder, "Modules", "Quick", "run.sh")))
             Assert.Equal(Server.ReleaseFiles(), Directory.GetFiles(Install.Folder).Select(Function(F) Path.GetFileName(F)).OrderBy(Function(N) N, StringComparer.Ordinal))
