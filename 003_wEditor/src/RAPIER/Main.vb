@@ -580,19 +580,24 @@ Public Module Main
                     End Try
                 End If
 
-                Do Until ProcScript.WaitForExit(100)
-                    Application.DoEvents()
-                Loop
-
-                WriteLineToLogFile(StrScriptPath & " exited with code " & CStr(ProcScript.ExitCode))
-
-                Return ProcScript.ExitCode
+                Return WaitForExitResponsive(ProcScript, StrScriptPath)
             End Using
         Catch ex As Exception
             WriteLineToLogFile("Unable to run " & StrScriptPath & ": " & ex.Message)
 
             Return -1
         End Try
+    End Function
+
+    'Waits for the process while the window stays responsive, then logs and returns its exit code
+    Private Function WaitForExitResponsive(ByVal ProcRunning As Process, ByVal StrName As String) As Integer
+        Do Until ProcRunning.WaitForExit(100)
+            Application.DoEvents()
+        Loop
+
+        WriteLineToLogFile(StrName & " exited with code " & CStr(ProcRunning.ExitCode))
+
+        Return ProcRunning.ExitCode
     End Function
 
 #End Region
@@ -1158,13 +1163,7 @@ Public Module Main
             WriteLineToLogFile("Starting " & StrProgram)
 
             Using ProcApplication As Process = Process.Start(PSI)
-                Do Until ProcApplication.WaitForExit(100)
-                    Application.DoEvents()
-                Loop
-
-                WriteLineToLogFile(StrProgram & " exited with code " & CStr(ProcApplication.ExitCode))
-
-                Return ProcApplication.ExitCode
+                Return WaitForExitResponsive(ProcApplication, StrProgram)
             End Using
         Catch ex As Exception
             'The exception's message may quote the whole command line

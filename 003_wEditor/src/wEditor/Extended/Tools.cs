@@ -44,36 +44,13 @@ namespace wEditor
     /// The external tools of the "Pick your custom app" menu, keyed by their menu text and kept
     /// in processes.xml beside the program.
     /// </summary>
-    public class CoProcess
+    public class CoProcess : Extended.XmlStore<CoProcess, RapierProcess>
     {
-        private static CoProcess instance;
-        private static readonly XmlSerializer serializer = new XmlSerializer(typeof(RapierProcess[]));
-
-        public string FileName { get; set; } = System.Windows.Forms.Application.StartupPath + "//processes.xml";
-
-        public Dictionary<string, RapierProcess> ProcesDictionary { get; } = new Dictionary<string, RapierProcess>();
-
-        public static CoProcess Instance()
+        public CoProcess() : base("processes.xml", process => process.Display)
         {
-            return instance ?? (instance = new CoProcess());
         }
 
-        public void Load()
-        {
-            ProcesDictionary.Clear();
-            if (!File.Exists(FileName)) return;
-            using (FileStream file = File.OpenRead(FileName))
-            {
-                foreach (RapierProcess process in (RapierProcess[])serializer.Deserialize(file))
-                    ProcesDictionary[process.Display] = process;
-            }
-        }
-
-        public void Save()
-        {
-            using (FileStream file = File.Create(FileName))
-                serializer.Serialize(file, ProcesDictionary.Values.ToArray());
-        }
+        public Dictionary<string, RapierProcess> ProcesDictionary => Items;
     }
 
     /// <summary>
