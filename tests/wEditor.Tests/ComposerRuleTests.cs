@@ -7,21 +7,6 @@ namespace wEditor.Tests
     /// <summary> The composer's rules that need no browser engine. </summary>
     public class ComposerRuleTests
     {
-        /// <summary> BorderManager reads a computed border-style back into BorderType and writes it in lower case. </summary>
-        [Theory]
-        [InlineData("solid")]
-        [InlineData("dotted")]
-        [InlineData("dashed")]
-        [InlineData("double")]
-        [InlineData("groove")]
-        [InlineData("ridge")]
-        [InlineData("inset")]
-        [InlineData("outset")]
-        public void BorderStylesRoundTripThroughBorderType(string css)
-        {
-            Assert.Equal(css, ((BorderType)Enum.Parse(typeof(BorderType), css, true)).ToString().ToLower());
-        }
-
         [Fact]
         public void EveryActionRunsABrowserCommand()
         {

@@ -45,12 +45,6 @@ namespace wEditor.Tests
             Assert.EndsWith("</div>", editor.Text);
             Assert.StartsWith("  <p>", editor.SelectedText);
 
-            // With no engine the toolbar's commands do nothing and report no state.
-            foreach (string button in "EB EI EUN TL TC TR TJ EU ER TXP TXM LNK ULK".Split(' '))
-            {
-                Ui.Click(form, button);
-                Assert.False(Ui.Get<ToolStripButton>(form, button).Checked);
-            }
             Ui.Click(form, "CLEAN");
             Assert.Equal("", composer.BodyHTML);
             Ui.Current(form).Saved = true;

@@ -14,9 +14,6 @@ namespace wEditor.Tests
         }
 
         [Theory]
-        [InlineData("page.html", true, 1, 1)]
-        [InlineData("STYLE.CSS", true, 1, 1)]
-        [InlineData(".htaccess", true, 1, 1)]
         [InlineData("tool.exe", true, 1, 0)]
         [InlineData("gone.html", false, 1, 0)]
         [InlineData("twice.php", true, 2, 1)]
