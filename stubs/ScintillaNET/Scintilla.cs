@@ -497,16 +497,6 @@ namespace ScintillaNET
             if (undoGroup > 0) undoGroup--;
         }
 
-        public bool CanUndo
-        {
-            get { return undo.Count > 0; }
-        }
-
-        public bool CanRedo
-        {
-            get { return redo.Count > 0; }
-        }
-
         public void Undo()
         {
             if (undo.Count == 0) return;
@@ -530,17 +520,12 @@ namespace ScintillaNET
             CheckSavePoint();
         }
 
-        /// <summary>Marks the current state as saved: Modified is false until the text moves away from it.</summary>
+        /// <summary>Marks the current state as saved: SavePointLeft comes when the text moves away from it.</summary>
         public void SetSavePoint()
         {
             savePoint = undo.Count;
             typingRun = false;
             CheckSavePoint();
-        }
-
-        public bool Modified
-        {
-            get { return modified; }
         }
 
         // Saves the text as it was before a change, once per undo group or run of keystrokes.

@@ -1,65 +1,38 @@
-// Stand-in for the Internet Explorer DOM interop (mshtml): only the interfaces and members wEditor
-// calls, declared as the COM dispatch interfaces they are (IIDs and DISPIDs of MSHTML), so that on
-// Windows the document of a WebBrowser binds to them. Mono's WebBrowser has no engine and hands out
-// no DOM. The HTMLDocument coclass is a plain managed document here (no COM activation, which
-// Mono cannot do): it only keeps the style sheets created on it and has no layout.
-using System.Collections.Generic;
-using System.Runtime.InteropServices;
-
+// Stand-in for the Internet Explorer DOM interop (mshtml): plain interfaces with only the members
+// wEditor calls, written from its callers. Mono has no COM and its WebBrowser has no engine, so it
+// hands out no DOM. HTMLDocument is a plain managed document here, with no layout.
 namespace mshtml
 {
-    [ComImport, Guid("3050F1FF-98B5-11CF-BB82-00AA00BDCE0B"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface IHTMLElement
     {
-        [DispId(-2147417611)]
-        void setAttribute([MarshalAs(UnmanagedType.BStr)] string strAttributeName, object AttributeValue, int lFlags = 1);
+        void setAttribute(string name, string value, int flags);
 
-        [DispId(-2147417610)]
-        [return: MarshalAs(UnmanagedType.BStr)]
-        string getAttribute([MarshalAs(UnmanagedType.BStr)] string strAttributeName, int lFlags = 0);
+        string getAttribute(string name, int flags);
     }
 
-    [ComImport, Guid("3050F2E3-98B5-11CF-BB82-00AA00BDCE0B"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface IHTMLStyleSheet
     {
-        [DispId(1014)]
-        string cssText { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+        string cssText { get; set; }
     }
 
-    [ComImport, Guid("332C4425-26CB-11D0-B483-00C04FD90119"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface IHTMLDocument2
     {
-        [DispId(1068)]
         IHTMLElement elementFromPoint(int x, int y);
 
-        [DispId(1071)]
-        IHTMLStyleSheet createStyleSheet([MarshalAs(UnmanagedType.BStr)] string bstrHref = "", int lIndex = -1);
+        IHTMLStyleSheet createStyleSheet(string href, int index);
     }
 
-    [ComImport, Guid("626FC520-A41E-11CF-A731-00A0C9082637"), CoClass(typeof(HTMLDocumentClass))]
-    public interface HTMLDocument : IHTMLDocument2
+    /// <summary>A detached document: nothing is laid out, and its style sheets are new and empty.</summary>
+    public class HTMLDocument : IHTMLDocument2
     {
-    }
-
-    /// <summary>A detached document: it holds the style sheets created on it, in order.</summary>
-    [ClassInterface(ClassInterfaceType.None)]
-    public class HTMLDocumentClass : HTMLDocument
-    {
-        private readonly List<IHTMLStyleSheet> styleSheets = new List<IHTMLStyleSheet>();
-
-        /// <summary>Nothing is laid out, so no element lies at any point.</summary>
         public IHTMLElement elementFromPoint(int x, int y)
         {
             return null;
         }
 
-        /// <summary>Adds an empty sheet at lIndex (at the end when -1 or out of range).</summary>
-        public IHTMLStyleSheet createStyleSheet(string bstrHref = "", int lIndex = -1)
+        public IHTMLStyleSheet createStyleSheet(string href, int index)
         {
-            HTMLStyleSheet sheet = new HTMLStyleSheet();
-            if (lIndex < 0 || lIndex > styleSheets.Count) styleSheets.Add(sheet);
-            else styleSheets.Insert(lIndex, sheet);
-            return sheet;
+            return new HTMLStyleSheet();
         }
 
         private class HTMLStyleSheet : IHTMLStyleSheet
