@@ -1,9 +1,6 @@
-using System;
-using System.ComponentModel;
 using System.Linq;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
-using wEditor.Extended;
 
 namespace wEditor
 {

@@ -1,5 +1,4 @@
 using System.ComponentModel;
-using System.Drawing;
 using ScintillaNET;
 
 namespace System.Windows.Forms
