@@ -19,16 +19,11 @@ namespace ScintillaNET
     /// <summary>The lexers the editor sets by file type; colouring itself is not done here.</summary>
     public enum Lexer
     {
-        Container = 0,
-        Null = 1,
-        Python = 2,
-        Cpp = 3,
-        Html = 4,
-        Xml = 5,
-        Sql = 7,
-        Css = 38,
-        PhpScript = 69,
-        Json = 120
+        Container,
+        Cpp,
+        Html,
+        Css,
+        PhpScript
     }
 
     public partial class Scintilla : Control
