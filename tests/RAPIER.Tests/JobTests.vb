@@ -124,10 +124,11 @@ Public Class JobTests
         Install.AddModule("Quick", "Fast")
         Dim StrOtherModules As String = Path.Combine(Install.Folder, "OtherModules")
         Directory.CreateDirectory(Path.Combine(StrOtherModules, "Nice"))
-        File.WriteAllLines(Path.Combine(StrOtherModules, "Nice", "module.ini"), {"Name=Nice", "Script=nice.sh", "Speed=Fast"})
+        File.WriteAllLines(Path.Combine(StrOtherModules, "Nice", "module.ini"), {"Name=Nice", "Script=nice.sh", "Speed=Fast", "Description=Niceness"})
         File.WriteAllText(Path.Combine(StrOtherModules, "Nice", "nice.sh"), "sleep 1; nice > nice.txt" & vbLf)
         Dim StrOtherResults As String = Path.Combine(Install.Folder, "OtherResults")
         Dim StrZip As String = Path.Combine(Install.Folder, "chosen.zip")
+        Dim StrShown As String = ""
 
         UserSession.Run(
             Sub(Session)
@@ -138,12 +139,14 @@ Public Class JobTests
                                               Options.cbProcessPriority.Text = "Idle"
                                               Options.TbZipFilename.Text = StrZip
                                           End Sub)
-                Main.LVModules.Items.Clear()
-                Main.ImportModules()
+                Assert.Equal({"Nice-Niceness"}, ItemTexts(Main))
+                'Opened again and left as shown
+                SetOptions(Session, Main, Sub(Options) StrShown = Options.TbResultsDirectory.Text)
                 Main.SelectFastScan()
                 Main.BtnRun.PerformClick()
             End Sub)
 
+        Assert.Equal(StrOtherResults, StrShown)
         Assert.Equal("19", File.ReadAllText(Path.Combine(Install.RunFolder, "Nice", "nice.txt")).Trim())
         Assert.StartsWith(Path.Combine(StrOtherResults, Environment.MachineName), Install.RunFolder)
         Assert.True(File.Exists(StrZip))
@@ -170,15 +173,21 @@ Public Class JobTests
     <Fact>
     Public Sub Forensic_SnapshotsAndReportGoIntoTheZip()
         Dim Install As New TestInstall
-        Install.AddModule("Dropper", "Fast", "echo dropped > ""$(dirname ""$0"")/dropped.txt""")
+        Install.AddModule("Dropper", "Fast", "sleep 1; echo dropped > ""$(dirname ""$0"")/dropped.txt""")
         StrSelectMode = "Fast"
+        Dim BolCancelShown As Boolean = False
 
         UserSession.Run(
             Sub(Session)
                 Dim Main As FrmMain = Session.StartMainForm()
                 SetOptions(Session, Main, Sub(Options) Options.CbForensicIntegrityCheck.Checked = True)
+                Session.OnTick = Sub()
+                                     If Main.ToolStripStatusLabel1.Text = "Running Dropper" Then BolCancelShown = Main.BtnCancel.Visible And Main.BtnCancel.Enabled And Not Main.BtnRun.Enabled
+                                 End Sub
                 Main.BtnRun.PerformClick()
             End Sub)
+
+        Assert.True(BolCancelShown)
 
         Dim StrReport As String = File.ReadAllText(Path.Combine(Install.RunFolder, "ForensicIntegrity", "Report.txt"))
         Assert.Contains("Added: " & Path.Combine(Install.Folder, "Modules", "Dropper", "dropped.txt") & vbTab, StrReport)

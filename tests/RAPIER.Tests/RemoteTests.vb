@@ -4,22 +4,27 @@ Imports System.IO
 Public Class RemoteTests
 
     <Fact>
-    Public Sub RemoteRun_RunsTheTickedModulesRemotelyRetainsTheirResultsAndLogsNoPassword()
+    Public Sub RemoteRun_RunsTheTickedModuleRemotelyRetainsItsResultsAndLogsNoPassword()
         Dim Install As TestInstall = NewRemoteInstall()
         Install.AddModule("Quick", "Fast", "echo quick > quick.txt")
         Install.AddModule("Thorough", "Slow", "echo thorough > thorough.txt")
-        Install.AddModule("Rare", "Other", "echo rare > rare.txt")
         Dim StrRetain As String = Path.Combine(Install.Folder, "retained results")
-        StrSelectMode = "Slow"
+        StrSelectMode = "Fast"
         StrRAPIERRunDescription = "Remote audit"
+        Dim User As UserSession
 
-        Dim User As UserSession = UserSession.Run(
-            Sub(Session)
-                Dim Main As FrmMain = Session.StartMainForm()
-                Session.OnTick = Sub() FillRemoteAuth("audited-host", "S3cret pw!", StrRetain)
-                Main.CbRemote.Checked = True
-                Main.BtnRun.PerformClick()
-            End Sub)
+        'Online, so that the remote side checks the server too
+        Using Server As New TestServer(Install)
+            Server.InstallProgram()
+            BolOnlineCheck = True
+            User = UserSession.Run(
+                Sub(Session)
+                    Dim Main As FrmMain = Session.StartMainForm()
+                    Session.OnTick = Sub() FillRemoteAuth("audited-host", "S3cret pw!", StrRetain)
+                    Main.CbRemote.Checked = True
+                    Main.BtnRun.PerformClick()
+                End Sub)
+        End Using
 
         Assert.StartsWith("RAPIER Run Complete: Remote RAPIER Run has completed", User.DialogsText())
         Assert.Matches("Remote RAPIER Run has completed\s+Total Module Execution Time: \d+ seconds", Install.Log())
@@ -28,8 +33,7 @@ Public Class RemoteTests
 
         'The remote system's results, copied there by the RAPIER the package ran
         Assert.Equal("quick", File.ReadAllText(Directory.GetFiles(StrRetain, "quick.txt", SearchOption.AllDirectories).Single()).Trim())
-        Assert.Single(Directory.GetFiles(StrRetain, "thorough.txt", SearchOption.AllDirectories))
-        Assert.Empty(Directory.GetFiles(StrRetain, "rare.txt", SearchOption.AllDirectories))
+        Assert.Empty(Directory.GetFiles(StrRetain, "thorough.txt", SearchOption.AllDirectories))
         Dim StrRemoteLog As String = File.ReadAllText(Directory.GetFiles(StrRetain, "RAPIER.log", SearchOption.AllDirectories).Single())
         Assert.Contains("RAPIER Run Description: Remote audit", StrRemoteLog)
         Assert.Contains("RAPIER GUI Disabled", StrRemoteLog)
@@ -98,18 +102,11 @@ Public Class RemoteTests
         Assert.False(BolOnlineCheck)
     End Sub
 
-    'An install holding the built program, with the RemoteExec stand-in in its tools folder and a folder for the remote systems
+    'An install with the RemoteExec stand-in in its tools folder and a folder for the remote systems
     Private Shared Function NewRemoteInstall() As TestInstall
         Dim Install As New TestInstall
         Directory.CreateDirectory(Path.Combine(Install.Folder, "tools"))
-        For Each StrFile As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
-            Select Case Path.GetFileName(StrFile)
-                Case "RAPIER.exe", "System.Buffers.dll", "System.Memory.dll", "System.Numerics.Vectors.dll", "System.Resources.Extensions.dll", "System.Runtime.CompilerServices.Unsafe.dll"
-                    File.Copy(StrFile, Path.Combine(Install.Folder, Path.GetFileName(StrFile)))
-                Case "RemoteExec.exe"
-                    File.Copy(StrFile, Path.Combine(Install.Folder, "tools", "RemoteExec.exe"))
-            End Select
-        Next
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "RemoteExec.exe"), Path.Combine(Install.Folder, "tools", "RemoteExec.exe"))
         Environment.SetEnvironmentVariable("REMOTEEXEC_ROOT", Path.Combine(Install.Folder, "remote systems"))
 
         StrRemoteSystemName = ""

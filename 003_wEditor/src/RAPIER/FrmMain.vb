@@ -97,7 +97,7 @@ Public Class FrmMain
                         WriteLineToLogFile("Since Local and Remote Checksums were not equal, running an update")
                         Call UpdateVersion()
                     End If
-                ElseIf Me.LVModules.Items.Count = 1 Then
+                ElseIf Me.LVModules.Items.Count = 1 AndAlso Me.LVModules.Items(0).Text = "No Modules Found" Then
                     WriteLineToLogFile("Since no modules were found, asking user if they would like to run an update now")
                     Call DisplaySplashScreen(False, myFrmSplashScreen)
                     Call DisplayMainScreen(True, FrmMainAccess)
@@ -541,8 +541,6 @@ Public Class FrmMain
                         UpdateStatus("Running Forensic Integrity Pre-Snapshot")
 
                         Call GenerateForensicSnapshot("Pre")
-
-                        InterfaceChange("Enable", True)
                     End If
 
                     For Each StrModules In StrSelectedModules

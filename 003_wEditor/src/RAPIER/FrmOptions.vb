@@ -27,7 +27,7 @@ Public Class FrmOptions
 
     Private Sub FrmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         TbModuleDirectory.Text = StrModuleDirectory
-        TbResultsDirectory.Text = StrRAPIERDirectory + "\Results"
+        TbResultsDirectory.Text = StrResultsDirectory
         ' If this changes the check state, CheckedChanged runs before the lines below set the
         ' enabled states.
         CbAutoZipResults.Checked = BolZIPResults
@@ -80,8 +80,6 @@ Public Class FrmOptions
     ''' handler, so it leaves every setting as it was.
     ''' </summary>
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' The box was filled from StrRAPIERDirectory, not StrResultsDirectory, so any difference
-        ' between the two counts as a change here.
         If StrResultsDirectory <> TbResultsDirectory.Text Then
             StrResultsDirectory = TbResultsDirectory.Text
             StrLogDirectory = StrResultsDirectory + "\" + StrMachineNameDateTimeAtLaunch
@@ -98,6 +96,8 @@ Public Class FrmOptions
         If StrModuleDirectory <> TbModuleDirectory.Text Then
             StrModuleDirectory = TbModuleDirectory.Text
             WriteLineToLogFile("Changed RAPIER Module directory to " + StrModuleDirectory)
+            FrmMainAccess.LVModules.Items.Clear()
+            FrmMainAccess.ImportModules()
         End If
         If StrProcessPriority <> cbProcessPriority.Text Then
             StrProcessPriority = cbProcessPriority.Text
