@@ -1,38 +1,5 @@
-' Stand-in for RAPIER's update/upload server (and, in MailSink.vb, for the mail server it sends its notices through).
-' The real servers can't be had; this one serves a release tree and stores uploads, on 127.0.0.1 only.
-' Every answer is computed from the files at the time of the request.
-'
-' Start:  RAPIERServer.exe <http port> <release folder> <uploads folder> <smtp port> <mail folder>
-' Prints one line once both are listening, then serves until it is ended.
-'
-' HTTP protocol (answers are UTF-8 plain text unless a file is downloaded):
-'   Settings in RAPIER:  StrCurrentVersionURL = http://127.0.0.1:<port>/current   (the release folder's root)
-'                        StrUploadURL         = http://127.0.0.1:<port>/upload
-'   A release URL is /current/<relative path>, "/" between names; spaces raw or as %20. Names are matched ignoring
-'   letter case (like the Windows server RAPIER was written for). "." and ".." are never matched.
-'   GET <file URL>                  the file's bytes (200)
-'   GET <folder URL>[?op=list]      the folder's immediate children, one line each: name<TAB>file  or  name<TAB>dir
-'   GET <URL>?op=exists             200 "file" or 200 "dir"; 404 "not found" when the server has neither
-'   GET <file URL>?op=sha1          SHA1 of the file, 40 lower-case hex digits
-'   GET <file URL>?op=md5           MD5 of the file, 32 lower-case hex digits
-'   GET <file URL>?op=info          version<TAB>date<TAB>size on one line:
-'                                   version a.b.c.d from the file's version resource ("0.0.0.0" when it has none),
-'                                   date = last write time in UTC as yyyy-MM-dd HH:mm:ss (invariant culture),
-'                                   size = bytes in plain digits
-'   GET <folder URL>?op=dirsha1     SHA1 of the whole tree below that folder, 40 lower-case hex digits:
-'                                   for each file below it (all depths), its path relative to that folder, written
-'                                   with "\" and a leading "\", lower-cased (invariant); files whose relative path
-'                                   contains "\results" or "\rapier.pdb" are left out (what an update never deletes);
-'                                   one line per file: relative path<TAB>SHA1 of the file (lower-case hex)<LF>;
-'                                   the lines sorted ordinally, joined, UTF-8 encoded, and that text's SHA1 in
-'                                   lower-case hex. No files: the SHA1 of nothing.
-'   GET <any URL>?op=ping           200 "pong" (reachability)
-'   POST /upload                    multipart/form-data (as WebClient.UploadFile sends it): the first part's file is
-'                                   stored as <uploads folder>\<its file name>
-'   PUT /upload/<name>              the body is stored as <uploads folder>\<name>
-'                                   Uploads answer 201 with the stored name; 400 when the body is not a zip file.
-'   Errors: 404 "not found" only when the path does not exist; 400 for a request that does not fit (a file op on a
-'   folder, a folder op on a file, an unknown op); 405 for /upload without POST or PUT; 500 with the error text when serving fails.
+' Stand-in for RAPIER's update/upload server (MailSink.vb: its mail server), on 127.0.0.1 only: it serves a release
+' folder at /current (files, and ?op= list, exists, sha1, md5, info, dirsha1, ping) and stores zips POSTed to /upload.
 Module RAPIERServer
 
     Private StrReleaseFolder As String
@@ -70,8 +37,8 @@ Module RAPIERServer
         Try
             If StrOp = "ping" Then
                 Answer(Context, 200, "pong")
-            ElseIf StrPath = "/upload" Or StrPath.StartsWith("/upload/") Then
-                ServeUpload(Context, Mid(StrPath, 9))
+            ElseIf StrPath = "/upload" Then
+                ServeUpload(Context)
             ElseIf StrPath = "/current" Or StrPath.StartsWith("/current/") Then
                 ServeRelease(Context, FindInRelease(Mid(StrPath, 9)), StrOp)
             Else
@@ -151,7 +118,7 @@ Module RAPIERServer
         Return StrLocal
     End Function
 
-    'The whole-tree checksum described at the top of this file
+    'The whole-tree checksum of RAPIER's DirectorySHA1Checksum
     Private Function DirectorySHA1(ByVal StrFolder As String) As String
         Dim LstLines As New List(Of String)
 
@@ -186,12 +153,13 @@ Module RAPIERServer
         End Try
     End Function
 
-    Private Sub ServeUpload(ByVal Context As HttpListenerContext, ByVal StrName As String)
+    Private Sub ServeUpload(ByVal Context As HttpListenerContext)
         Dim BytBody() As Byte
         Dim StrContentType As String = If(Context.Request.ContentType, "")
+        Dim StrName As String = ""
 
-        If Context.Request.HttpMethod <> "POST" And Context.Request.HttpMethod <> "PUT" Then
-            Answer(Context, 405, "POST or PUT a zip file")
+        If Context.Request.HttpMethod <> "POST" Then
+            Answer(Context, 405, "POST a zip file")
             Exit Sub
         End If
 

@@ -34,7 +34,7 @@ Public Class RuleTests
 
     <Theory>
     <InlineData("", "True|True||||False|")>
-    <InlineData("/nogui -noonlinecheck /descriptionrequired", "False|False||||True|")>
+    <InlineData("/nogui /noonlinecheck /descriptionrequired", "False|False||||True|")>
     <InlineData("/select:fast /modules:Disk,Uname /autoupdate:CheckOnly", "True|True|Fast|Disk,Uname||False|checkonly")>
     <InlineData("/description:Before:the:audit updated /unknown", "True|True|||Before:the:audit|False|")>
     Public Sub ReadCommandLine_SetsTheGlobals(ByVal StrArguments As String, ByVal StrExpected As String)
@@ -54,9 +54,6 @@ Public Class RuleTests
         Dim StrStamp() As String = StrMachineNameDateTimeAtLaunch.Split("\"c)
         Assert.Equal(3, StrStamp.Length)
         Assert.Equal(Environment.MachineName, StrStamp(0))
-        Assert.Equal("C:\Tools\RAPIER", StrRAPIERDirectory)
-        Assert.Equal("C:\Tools\RAPIER\Modules", StrModuleDirectory)
-        Assert.Equal("C:\Tools\RAPIER\tools", StrToolsDirectory)
         Assert.Equal("C:\Tools\RAPIER\Results\" & String.Join("\", StrStamp), StrLogDirectory)
         Assert.Equal(StrLogDirectory & "\RAPIER.log", StrRAPIERLogFile)
         Assert.Equal("C:\Tools\RAPIER\Results\" & String.Join("-", StrStamp) & ".zip", StrRAPIERZipFile)

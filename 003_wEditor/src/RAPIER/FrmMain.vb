@@ -1103,7 +1103,7 @@ Public Class FrmMain
     End Function
 
     'Wraps a value in quotes so it is passed as a single command line argument
-    Private Function QuoteArgument(ByVal StrArgument As String) As String
+    Friend Shared Function QuoteArgument(ByVal StrArgument As String) As String
         If StrArgument Is Nothing Then StrArgument = ""
         StrArgument = Regex.Replace(StrArgument, "(\\*)""", "$1$1\""")
         StrArgument = Regex.Replace(StrArgument, "(\\+)$", "$1$1")

@@ -1,9 +1,5 @@
 Namespace RAPIER
-''' <summary>
-''' The program's globals, its start and the procedures the forms call.
-''' Paths are written with "\" like the rest of the program; NativePath turns them into the
-''' platform's form where they are handed to another program.
-''' </summary>
+'The program's globals, its start and the procedures the forms call; paths are written with "\", NativePath gives the platform's form
 Public Module Main
 
     'Setting a global version of FrmMain (set by FrmMain_Load)
@@ -91,7 +87,6 @@ Public Module Main
         Call EndProgram(0)
     End Sub
 
-    ''' <summary>Sets the paths of the install in StrInstallDirectory and of this run, and the defaults.</summary>
     Public Sub SetStartupValues(ByVal StrInstallDirectory As String)
         Dim DTLaunch As Date = Now
 
@@ -134,12 +129,7 @@ Public Module Main
         BolRemoteRun = False
     End Sub
 
-    ''' <summary>
-    ''' Reads the switches: /nogui, /select:Fast|Slow|All, /modules:Name1,Name2, /description:text,
-    ''' /descriptionrequired, /noonlinecheck, /autoupdate:full|updateonly|checkonly; on the remote side of a
-    ''' remote run also /remote, /retain:path, /forensic and /priority:name (BuildRemoteCommandLineArguments).
-    ''' Switches may start with "/" or "-"; anything else (such as "updated") is left alone.
-    ''' </summary>
+    'Anything that is not a "/" switch (such as "updated") is left alone
     Public Sub ReadCommandLine(ByVal StrArguments() As String)
         Dim StrArgument As String
         Dim StrSwitch As String
@@ -147,7 +137,7 @@ Public Module Main
         Dim IntColon As Integer
 
         For Each StrArgument In StrArguments
-            If Len(StrArgument) < 2 OrElse Not (StrArgument.StartsWith("/") Or StrArgument.StartsWith("-")) Then
+            If Len(StrArgument) < 2 OrElse Not StrArgument.StartsWith("/") Then
                 Continue For
             End If
 
@@ -284,7 +274,6 @@ Public Module Main
         End Try
     End Sub
 
-    ''' <summary>Copies a folder and everything below it; existing files are overwritten.</summary>
     Public Sub DirectoryCopy(ByVal StrSource As String, ByVal StrDestination As String)
         Dim StrEntry() As String
 
@@ -304,7 +293,7 @@ Public Module Main
         Next
     End Sub
 
-    ''' <summary>Immediate children of a folder: (0) full path, (1) "file" or "directory".</summary>
+    'Immediate children of a folder: (0) full path, (1) "file" or "directory"
     Public Function DirectoryListing(ByVal StrDirectory As String) As String()()
         Dim LstEntries As New List(Of String())
         Dim StrBase As String = StrDirectory.TrimEnd("\"c, "/"c)
@@ -343,7 +332,6 @@ Public Module Main
         End Try
     End Function
 
-    ''' <summary>Last write time (UTC) as yyyy-MM-dd HH:mm:ss; "" when unknown.</summary>
     Public Function FileDate(ByVal StrPath As String) As String
         Try
             Return IO.File.GetLastWriteTimeUtc(StrPath).ToString("yyyy-MM-dd HH:mm:ss")
@@ -352,7 +340,6 @@ Public Module Main
         End Try
     End Function
 
-    ''' <summary>Size in bytes as digits; "" when unknown.</summary>
     Public Function FileSize(ByVal StrPath As String) As String
         Try
             Return CStr(New IO.FileInfo(StrPath).Length)
@@ -361,7 +348,7 @@ Public Module Main
         End Try
     End Function
 
-    ''' <summary>True when two FileDate values lie exactly one hour apart (a daylight saving shift).</summary>
+    'True when two FileDate values lie exactly one hour apart (a daylight saving shift)
     Public Function TestDSTBug(ByVal StrLocalDate As String, ByVal StrRemoteDate As String) As Boolean
         Dim DTLocal As Date
         Dim DTRemote As Date
@@ -407,10 +394,7 @@ Public Module Main
 
 #Region "Modules"
 
-    ''' <summary>
-    ''' Fills ArrModules from the module folders under StrModuleDirectory, in folder name order.
-    ''' Each folder holds a module.ini with Name, Script, Speed, Description, Config and RequiredFiles.
-    ''' </summary>
+    'Fills ArrModules from the module.ini of each folder under StrModuleDirectory, in folder name order
     Public Sub BuildModuleList()
         Dim LstModules As New List(Of String())
         Dim StrFolder As String
@@ -471,7 +455,6 @@ Public Module Main
         Return DictModule
     End Function
 
-    ''' <summary>True if the module's script and every file named in its RequiredFiles are present.</summary>
     Public Function ValidateModuleRequiredFiles(ByVal StrModuleFolder As String) As Boolean
         Dim DictModule As Dictionary(Of String, String) = ReadModuleDescriptor(StrModuleFolder)
         Dim StrFile As String
@@ -492,10 +475,7 @@ Public Module Main
         Return BolAllPresent
     End Function
 
-    ''' <summary>
-    ''' Runs a module's script with this run's folder for it (StrLogDirectory\name) as working
-    ''' folder and first argument, at StrProcessPriority, and waits for it.
-    ''' </summary>
+    'This run's folder for the module (StrLogDirectory\name) is the script's working folder and first argument
     Public Function RunRAIPERModule(ByVal StrScriptPath As String) As Integer
         Dim StrModule() As String
         Dim StrModuleName As String = Mid(StrScriptPath, Math.Max(InStrRev(StrScriptPath, "\"), InStrRev(StrScriptPath, "/")) + 1)
@@ -514,7 +494,6 @@ Public Module Main
         Return RunScriptWait(StrScriptPath, """" & NativePath(StrOutputDirectory) & """", StrOutputDirectory, True)
     End Function
 
-    ''' <summary>Runs the configuration program named in the module's Config, in the module's folder, and waits.</summary>
     Public Sub ConfigureModule(ByVal StrModuleName As String)
         Dim StrModule() As String
 
@@ -604,10 +583,7 @@ Public Module Main
 
 #Region "Forensic integrity and zip"
 
-    ''' <summary>
-    ''' Records path, size and write time of every file under the install folder and the
-    ''' temporary folder (the results folder left out) in ForensicIntegrity\Pre.txt or Post.txt.
-    ''' </summary>
+    'Path, size and write time of each file under the install and temporary folders (results left out)
     Public Sub GenerateForensicSnapshot(ByVal StrPrePost As String)
         Dim LstLines As New List(Of String)
         Dim StrRoot As String
@@ -651,7 +627,6 @@ Public Module Main
         End Try
     End Sub
 
-    ''' <summary>Writes ForensicIntegrity\Report.txt: the files added, removed and changed between Pre and Post.</summary>
     Public Sub DiffForensicSnapshots()
         Dim StrForensicDirectory As String = StrLogDirectory & "\ForensicIntegrity"
         Dim DictPre As Dictionary(Of String, String) = ReadSnapshot(StrForensicDirectory & "\Pre.txt")
@@ -704,7 +679,6 @@ Public Module Main
         Return DictSnapshot
     End Function
 
-    ''' <summary>While Auto-Zip is on, zips this run's folder into StrRAPIERZipFile.</summary>
     Public Sub GenerateZipFile()
         If BolZIPResults = False Then
             WriteLineToLogFile("Auto-Zip is off, results not zipped")
@@ -732,7 +706,6 @@ Public Module Main
     'Milliseconds the online check at start waits for the server
     Private Const IntOnlineCheckTimeout As Integer = 5000
 
-    ''' <summary>True when the upload server answers; with BolSetOnlineStatus the answer is kept in BolOnline.</summary>
     Public Function TestUploadConnection(ByVal BolSetOnlineStatus As Boolean) As Boolean
         Dim BolConnected As Boolean = HTTPRequest(StrUploadURL, "ping", , IntOnlineCheckTimeout) IsNot Nothing
 
@@ -743,10 +716,8 @@ Public Module Main
         Return BolConnected
     End Function
 
-    ''' <summary>
-    ''' SHA1 of a whole install tree, computed as the update server does: for each file below the folder (results and
-    ''' rapier.pdb left out) the line "\relative\path" (lower case) TAB its SHA1 LF; the lines in ordinal order, as UTF-8.
-    ''' </summary>
+    'As the server computes it: a line "\relative\path" (lower case) TAB SHA1 LF per file (results and rapier.pdb left
+    'out), the lines in ordinal order, as UTF-8
     Public Function DirectorySHA1Checksum(ByVal StrDirectory As String) As String
         Dim LstLines As New List(Of String)
         Dim StrFolder As String = NativePath(StrDirectory).TrimEnd(IO.Path.DirectorySeparatorChar)
@@ -770,12 +741,11 @@ Public Module Main
         End Using
     End Function
 
-    ''' <summary>The server's DirectorySHA1Checksum of a folder of the current version, given as "\" or "\a\b".</summary>
     Public Function HTTPDirectorySHA1ChecksumCheck(ByVal StrRelativePath As String) As String
         Return If(HTTPRequest(StrCurrentVersionURL & Replace(StrRelativePath, "\", "/"), "dirsha1"), "").Trim()
     End Function
 
-    ''' <summary>A server folder's immediate children: (0) name, (1) "file" or "dir"; empty when it can't be listed.</summary>
+    '(0) name, (1) "file" or "dir"; empty when the folder can't be listed
     Public Function HTTPDirectoryListing(ByVal StrURL As String) As String()()
         Dim LstEntries As New List(Of String())
         Dim StrLine As String
@@ -798,7 +768,7 @@ Public Module Main
         Return If(HTTPRequest(StrURL, "md5"), "").Trim()
     End Function
 
-    ''' <summary>(0) file version, (1) date in FileDate's form, (2) size; three empty values when unknown.</summary>
+    '(0) file version, (1) date in FileDate's form, (2) size; three empty values when unknown
     Public Function HTTPVersionCheck(ByVal StrURL As String) As String()
         Dim StrInfo() As String = Split(If(HTTPRequest(StrURL, "info"), "").Trim(), vbTab)
 
@@ -831,17 +801,13 @@ Public Module Main
         Return StrAnswer.Trim() = StrKind
     End Function
 
-    ''' <summary>Downloads a file of the current version over StrLocalFile, creating its folder.</summary>
     Public Sub UpdateFile(ByVal StrURL As String, ByVal StrLocalFile As String)
         If DownloadFile(StrURL, StrLocalFile & ".new") Then
             ReplaceFile(StrLocalFile & ".new", StrLocalFile)
         End If
     End Sub
 
-    ''' <summary>
-    ''' Puts the new RAPIER.exe in place of the running one and restarts RAPIER with its arguments and "updated".
-    ''' A running exe can't be deleted on Windows but can be renamed: it is left as .old for the restarted RAPIER to remove.
-    ''' </summary>
+    'A running exe can't be deleted on Windows but can be renamed: it is left as .old for the restarted RAPIER to remove
     Public Sub UpdateRAPIEREXEFile()
         Dim StrExe As String = GetType(Main).Assembly.Location
         Dim StrArguments As String = ""
@@ -853,14 +819,14 @@ Public Module Main
 
         For Each StrArgument In Environment.GetCommandLineArgs().Skip(1)
             If StrArgument <> "updated" Then
-                StrArguments = StrArguments & QuoteWindowsArgument(StrArgument) & " "
+                StrArguments = StrArguments & FrmMain.QuoteArgument(StrArgument) & " "
             End If
         Next
         StrArguments = StrArguments & "updated"
 
         Try
             If Type.GetType("Mono.Runtime") IsNot Nothing Then
-                Process.Start(New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, NativeArguments(QuoteWindowsArgument(StrExe) & " " & StrArguments)) With {.UseShellExecute = False})
+                Process.Start(New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, NativeArguments(FrmMain.QuoteArgument(StrExe) & " " & StrArguments)) With {.UseShellExecute = False})
             Else
                 Process.Start(New ProcessStartInfo(StrExe, StrArguments) With {.UseShellExecute = False})
             End If
@@ -957,7 +923,6 @@ Public Module Main
     'The file UploadResultsZipFile sent last, named in the notice
     Private StrUploadedZipFile As String = ""
 
-    ''' <summary>Uploads a results zip to StrUploadURL; True when the server took it.</summary>
     Public Function UploadResultsZipFile(ByVal StrZipFile As String) As Boolean
         Try
             Using WC As New Net.WebClient
@@ -975,7 +940,6 @@ Public Module Main
         End Try
     End Function
 
-    ''' <summary>Mails the notice that results were uploaded, with the modules that ran (one a line).</summary>
     Public Sub SendEmail(ByVal StrModulesIncluded As String)
         Dim StrBody As String = "RAPIER results were uploaded." & vbNewLine _
                                 & "System: " & StrMachineNameDateTimeAtLaunch & vbNewLine _
@@ -1003,11 +967,7 @@ Public Module Main
     'The zip entry of a remote package that holds the remote command line
     Private Const StrRemoteOptionsEntry As String = "RemoteOptions.txt"
 
-    ''' <summary>
-    ''' The command line of the RAPIER run on the remote system (read there by ReadCommandLine): remote mode, no GUI
-    ''' unless it is to be displayed, the modules' names, the description, the results to retain and the run's
-    ''' options. It holds no password.
-    ''' </summary>
+    'The command line of the RAPIER run on the remote system (read there by ReadCommandLine); it holds no password
     Public Function BuildRemoteCommandLineArguments(ByVal StrModules()() As String) As String
         Dim LstArguments As New List(Of String) From {"/remote"}
         Dim LstNames As New List(Of String)
@@ -1036,14 +996,10 @@ Public Module Main
             LstArguments.Add("/noonlinecheck")
         End If
 
-        Return Join(LstArguments.Select(AddressOf QuoteWindowsArgument).ToArray(), " ")
+        Return Join(LstArguments.Select(AddressOf FrmMain.QuoteArgument).ToArray(), " ")
     End Function
 
-    ''' <summary>
-    ''' Writes StrRAPIERRemoteEXEFile: the install's RAPIER.exe followed by a zip of RAPIER.exe and the files beside
-    ''' it, tools and the given modules' folders (under Modules), with StrOptions as the remote command line. Run,
-    ''' the package unpacks itself and runs that RAPIER (RunRemotePackage).
-    ''' </summary>
+    'The zip holds the files beside RAPIER.exe, tools, the given modules' folders and StrOptions
     Public Sub GenerateRemotePackage(ByVal StrModules()() As String, ByVal StrOptions As String)
         Dim StrModule() As String
         Dim StrModuleFolder As String
@@ -1095,11 +1051,7 @@ Public Module Main
         End If
     End Sub
 
-    ''' <summary>
-    ''' When StrProgramFile is a remote package, unpacks it into the folder of its name beside it, runs the RAPIER.exe
-    ''' there with the package's command line and waits for that run, whose exit code goes into IntExitCode.
-    ''' False, and nothing done, for any other program file.
-    ''' </summary>
+    'A remote package unpacks into the folder of its name beside it and runs the RAPIER there; False for any other program
     Friend Function RunRemotePackage(ByVal StrProgramFile As String, ByRef IntExitCode As Integer) As Boolean
         Dim BytTrailer(15) As Byte
         Dim BytZip() As Byte
@@ -1140,11 +1092,8 @@ Public Module Main
         Return True
     End Function
 
-    ''' <summary>
-    ''' Runs a whole command line (the program, in quotes or not, then its arguments) with its window shown or not
-    ''' and waits for it while the window stays responsive. Returns its exit code, -1 when it can't be started.
-    ''' The command line may hold a password, so only the program is logged. StrText is not used.
-    ''' </summary>
+    'Waits while the window stays responsive; -1 when the program can't be started. Only the program is logged: the
+    'command line may hold a password
     Public Function RunExternalApplicationWait(ByVal StrCommandLine As String, ByVal BolShowWindow As Boolean, ByVal StrText As String) As Integer
         'The program ends at its closing quote, else with ".exe" (its folder may hold blanks), else at the first blank
         Dim IntProgramEnd As Integer = InStr(1, StrCommandLine & " ", ".exe ", CompareMethod.Text) + 3
@@ -1173,18 +1122,7 @@ Public Module Main
         End Try
     End Function
 
-    'An argument in the form Windows programs split back: in quotes when it holds blanks or quotes
-    Private Function QuoteWindowsArgument(ByVal StrArgument As String) As String
-        If StrArgument <> "" And StrArgument.IndexOfAny(New Char() {" "c, ControlChars.Tab, """"c}) < 0 Then
-            Return StrArgument
-        End If
-
-        'Backslashes before a quote, and at the end before the closing quote, are doubled
-        StrArgument = Text.RegularExpressions.Regex.Replace(StrArgument, "(\\*)""", "$1$1\""")
-        Return """" & Text.RegularExpressions.Regex.Replace(StrArgument, "(\\+)$", "$1$1") & """"
-    End Function
-
-    ''' <summary>The arguments of a command line, split as Windows programs split them.</summary>
+    'The arguments of a command line, split as Windows programs split them
     Friend Function SplitWindowsCommandLine(ByVal StrCommandLine As String) As String()
         Dim LstArguments As New List(Of String)
         Dim SBArgument As New Text.StringBuilder
