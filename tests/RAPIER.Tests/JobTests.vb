@@ -28,13 +28,11 @@ Public Class JobTests
     End Sub
 
     <Theory>
-    <InlineData("BtnSelectFastScan", "TFF")>
     <InlineData("SelectFastScanToolStripMenuItem", "TFF")>
-    <InlineData("BtnSelectSlowScan", "TFT")>
     <InlineData("SelectSlowScanToolStripMenuItem", "TFT")>
     <InlineData("SelectAllScanToolStripMenuItem", "TTT")>
     <InlineData("ClearSelectionsToolStripMenuItem", "FFF")>
-    Public Sub Selection_ButtonsAndMenu(ByVal StrControl As String, ByVal StrExpected As String)
+    Public Sub Selection_FromTheMenu(ByVal StrControl As String, ByVal StrExpected As String)
         Dim Install As New TestInstall
         Install.AddModule("Quick", "Fast")
         Install.AddModule("Rare", "Other")
@@ -47,11 +45,7 @@ Public Class JobTests
                 Assert.Equal("TTT", CheckedPattern(Main))
 
                 Dim Control As Object = GetType(FrmMain).GetField("_" & StrControl, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Main)
-                If TypeOf Control Is Button Then
-                    CType(Control, Button).PerformClick()
-                Else
-                    CType(Control, MenuItem).PerformClick()
-                End If
+                CType(Control, MenuItem).PerformClick()
                 Assert.Equal(StrExpected, CheckedPattern(Main))
             End Sub)
     End Sub
