@@ -23,7 +23,7 @@ namespace wEditor.Tests
         [Theory]
         [InlineData(Database.Mode.connect, "select SCHEMA_NAME from SCHEMATA where SCHEMA_NAME='weditor_test'", "weditor_test")]
         [InlineData(Database.Mode.multi, "SELECT id, name, notes FROM people ORDER BY id", "1 Ann first|2 Bob ")]
-        [InlineData(Database.Mode.getcolums, "SELECT * FROM `people` ", "id int PRI 0|name varchar  1|notes text  2")]
+        [InlineData(Database.Mode.getcolums, "SELECT * FROM `people` ", "id uint32 pri 0|name varchar  1|notes text  2")]
         [InlineData(Database.Mode.exe, "UPDATE people SET notes='x'", "2")]
         [InlineData(Database.Mode.insert, "INSERT INTO people (name) VALUES ('Cid')", "3")]
         public void EachModeReturnsItsResult(Database.Mode mode, string sql, string expected)

@@ -110,6 +110,11 @@ namespace wEditor.Tests
             Assert.Equal("<p>long text</p>", Db.Scalar("SELECT notes FROM people WHERE id=2"));
             Assert.Equal("first", Db.Scalar("SELECT notes FROM people WHERE id=1"));
             tab.Saved = true;
+
+            Db.Exec("CREATE OR REPLACE VIEW people_view AS SELECT * FROM people");
+            Db.Choose(helper, "test", Schema, "people_view");
+            Db.EditCell(helper, 0, 1, "Ada");
+            Assert.Equal("Ada", Db.Scalar("SELECT name FROM people WHERE id=1"));
             form.Close();
         }
 

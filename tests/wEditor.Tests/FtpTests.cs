@@ -166,9 +166,12 @@ namespace wEditor.Tests
             Ui.OnDialog(d =>
             {
                 d.Controls["host"].Text = "127.0.0.1";
-                d.Controls["port"].Text = ftp.Port.ToString();
+                d.Controls["port"].Text = FtpServers.FreePort().ToString();
                 d.Controls["username"].Text = FtpServers.User;
                 d.Controls["password"].Text = "wrong";
+                Ui.Press(d, "Check");
+                Assert.Contains("Unable to connect", d.Controls["ResponseT"].Text);
+                d.Controls["port"].Text = ftp.Port.ToString();
                 Ui.Press(d, "Check");
                 Assert.Contains("530", d.Controls["ResponseT"].Text);
                 Assert.False(d.Controls["OkAddFtp"].Enabled);
@@ -212,6 +215,12 @@ namespace wEditor.Tests
             Assert.Equal(".. new.css page.html", Listing(form));
             ClickEntry(form, "listServer", "ListServer_MouseDown1", "..", MouseButtons.Left, 2);
             Assert.Equal("site index.html style.css", Listing(form));
+            Directory.Delete(Path.Combine(ftp.Root, "site"), true);
+            ClickEntry(form, "listServer", "ListServer_MouseDown1", "site", MouseButtons.Left, 2);
+            Assert.Contains("550", Tool.Notes(form));
+            Ui.Call(form, "ListServer_KeyDown", null, new KeyEventArgs(Keys.F5));
+            Wait(form);
+            Assert.Equal("index.html style.css", Listing(form));
 
             Ui.Click(form, "StopWorker");
             Assert.Empty(Get<ListBox>(form, "listServer").Items);

@@ -147,7 +147,8 @@ namespace wEditor.Tests
             {
                 Tool.Field<ListBox>(d, "list").SelectedIndex = 0;
                 Tool.Field<ComboBox>(d, "target").SelectedItem = RapierProcess.OUTARGET.EDITOR;
-                Tool.Field<TextBox>(d, "arguments").Text = "-";
+                Tool.Field<TextBox>(d, "application").Text = "/bin/sed";
+                Tool.Field<TextBox>(d, "arguments").Text = "y/abcdef/ABCDEF/";
                 Ui.Press(d, "Update");
                 Ui.Press(d, "OK");
             });
@@ -155,7 +156,11 @@ namespace wEditor.Tests
             Assert.Single(apps.DropDownItems);
             Ui.Current(form).Editor.Text = "abc";
             Tool.Item(apps, "Cat").PerformClick();
-            Assert.Equal("abc", Ui.Current(form).Editor.Text.Trim());
+            Assert.Equal("ABC", Ui.Current(form).Editor.Text);
+            Ui.Current(form).Editor.Text = "abc def";
+            Ui.Current(form).Editor.SetSelection(7, 4);
+            Tool.Item(apps, "Cat").PerformClick();
+            Assert.Equal("abc DEF", Ui.Current(form).Editor.Text);
             Assert.Equal(RapierProcess.OUTARGET.EDITOR, CoProcess.Instance().ProcesDictionary["Cat"].Target);
 
             Ui.OnDialog(d =>
@@ -283,10 +288,11 @@ namespace wEditor.Tests
             Ui.Click(form, "toolSpot");
             Assert.True(Tool.Until(() => File.Exists(marker)));
 
-            string version = null;
-            Ui.OnDialog(d => { version = Tool.Field<Label>(d, "version").Text; Ui.Press(d, "OK"); });
+            string version = null, site = null;
+            Ui.OnDialog(d => { version = Tool.Field<Label>(d, "version").Text; site = Tool.Field<LinkLabel>(d, "site").Text; Ui.Press(d, "OK"); });
             Ui.Click(form, "toolStripButton8");
             Assert.StartsWith(form.SoftwVersion, version);
+            Assert.Equal("http://127.0.0.1:8000/", site);
             form.Close();
         }
     }

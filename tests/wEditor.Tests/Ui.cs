@@ -25,10 +25,15 @@ namespace wEditor.Tests
             return form;
         }
 
-        /// <summary> Starts from default settings and no recent list. </summary>
+        /// <summary>
+        /// Starts as on a first run: no user.config (Mono keeps it in a folder named after the
+        /// test domain) and no recent list.
+        /// </summary>
         public static void Reset()
         {
-            Settings.Default.Reset();
+            foreach (string config in Directory.GetFiles(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData, Environment.SpecialFolderOption.Create), "user.config", SearchOption.AllDirectories))
+                if (config.Contains(AppDomain.CurrentDomain.FriendlyName + "_")) File.Delete(config);
+            Settings.Default.Reload();
             File.Delete(Path.Combine(Application.StartupPath, "recent.txt"));
         }
 

@@ -1055,7 +1055,7 @@ namespace wEditor
 		}
 		private void OpenBrowser_Click(object sender, EventArgs e)
 		{
-			System.Diagnostics.Process.Start(Settings.Default.updateurl + "?start");
+			System.Diagnostics.Process.Start("https://editor-site.example/?start");
 		}
 
 		private void ToolStripButton1_Click_2(object sender, EventArgs e)

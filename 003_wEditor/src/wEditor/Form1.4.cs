@@ -599,7 +599,7 @@ namespace wEditor
 		}
 		private void InserTable2_Click(object sender, EventArgs e)
 		{
-
+			htmlEditor1.InsertHtml("<table><tr><td></td><td></td></tr><tr><td></td><td></td></tr></table>", false);
 		}
 
 		/// <summary>

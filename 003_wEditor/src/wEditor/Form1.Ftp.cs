@@ -18,6 +18,7 @@ namespace wEditor
     public partial class Form1 : Form
     {
         private readonly Queue<WorkerKommand> WorkQueue = new Queue<WorkerKommand>();
+        private List<string> ListedFolder;
 
         /// <summary>
         /// Fills "Connect to FTP" with the saved servers.
@@ -166,6 +167,7 @@ namespace wEditor
             if (e.Error != null)
             {
                 if (workmode == DOWORK.LISTROOT) StopWorker_Click(sender, e);
+                if (workmode == DOWORK.LISTFOLDER) RootIterations = ListedFolder;
                 textStatusFTP2.Text = e.Error.Message;
                 ADD2NOT(e.Error.Message, Notify.DANGER);
             }
@@ -218,12 +220,14 @@ namespace wEditor
         }
 
         /// <summary>
-        /// Enters a folder (".." goes up) or opens a text file the editor takes in a new tab.
+        /// Enters a folder (".." goes up) or opens a text file the editor takes in a new tab. A
+        /// folder that cannot be listed leaves the path as it was.
         /// </summary>
         private void OpenRemote(FTPListItem item)
         {
             if (item.tipo == FTPListItem.TIPO.FOLDER)
             {
+                ListedFolder = new List<string>(RootIterations);
                 if (item.nome == "..") RootIterations.RemoveAt(RootIterations.Count - 1);
                 else RootIterations.Add(item.nome);
                 RunWork(DOWORK.LISTFOLDER, RemoteFolder());

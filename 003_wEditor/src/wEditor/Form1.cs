@@ -606,9 +606,9 @@ namespace wEditor
                     // Wrapping the replacement in one undo action lets a single undo restore the
                     // text as it was before the tool ran.
                     editor.BeginUndoAction();
-                    // Output goes either to the notification list or replaces the whole editor
-                    // text, even when only a selection was sent.
-                    if (dep.Target == RapierProcess.OUTARGET.MESSAGES) this.ADD2NOT(output, Notify.INFO);else editor.Text = output;
+                    // Output goes either to the notification list or replaces the text that was
+                    // sent: the selection, or the whole editor text when nothing was selected.
+                    if (dep.Target == RapierProcess.OUTARGET.MESSAGES) this.ADD2NOT(output, Notify.INFO);else Action(output);
                     editor.EndUndoAction();
                     // The temp file is removed only after the output has been read, since the tool
                     // may still be reading it until it exits its output.

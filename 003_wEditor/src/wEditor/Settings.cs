@@ -13,6 +13,15 @@ namespace wEditor
 
         public static Settings Default => defaultInstance;
 
+        /// <summary>
+        /// Mono's provider writes a setting still on its default as an empty value, so each one
+        /// is given its value before a save.
+        /// </summary>
+        public Settings()
+        {
+            SettingsSaving += (s, e) => { foreach (SettingsPropertyValue value in PropertyValues) value.PropertyValue = value.PropertyValue; };
+        }
+
         [UserScopedSetting, DefaultSettingValue("True")]
         public bool HtmlEditorClosed { get => (bool)this[nameof(HtmlEditorClosed)]; set => this[nameof(HtmlEditorClosed)] = value; }
 
@@ -58,7 +67,7 @@ namespace wEditor
         [UserScopedSetting, DefaultSettingValue("")]
         public string dbpass { get => (string)this[nameof(dbpass)]; set => this[nameof(dbpass)] = value; }
 
-        /// <summary> The program's site: it publishes version.txt and wEditorSetup.exe, and opens with "?start". </summary>
+        /// <summary> The program's site: it publishes version.txt and wEditorSetup.exe. </summary>
         [UserScopedSetting, DefaultSettingValue("http://127.0.0.1:8000/")]
         public string updateurl { get => (string)this[nameof(updateurl)]; set => this[nameof(updateurl)] = value; }
     }
