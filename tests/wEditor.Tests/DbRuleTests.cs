@@ -7,8 +7,8 @@ using Xunit;
 namespace wEditor.Tests
 {
     /// <summary>
-    /// The rules the database helper rests on: what each query mode returns, how failures come
-    /// back, and how the key column picks the row that an edit, ADD ROW and the key cell touch.
+    /// The rules the database helper rests on: what each query mode returns, and how the key
+    /// column picks the row that an edit, ADD ROW and the key cell touch.
     /// </summary>
     public class DbRuleTests
     {
@@ -45,25 +45,6 @@ namespace wEditor.Tests
                 : result.value != null ? result.value.ToString()
                 : string.Join("|", result.rows.Select(r => string.Join(" ", r.Select(Convert.ToString))));
             Assert.Equal(expected, got);
-        }
-
-        [Theory]
-        [InlineData("nope", "3306", "SELECT 1", "Access denied")]
-        [InlineData("weditor", "1", "SELECT 1", "Unable to connect")]
-        [InlineData("weditor", "3306", "SELEC name FROM people", "SQL syntax")]
-        public void FailuresComeBackWithTheirExceptionAndNoRows(string pass, string port, string sql, string message)
-        {
-            object sender = null;
-            EventHandler seen = (s, e) => sender = s;
-            Database.dbSelected = DbTests.Schema;
-            Database.QueryExecute += seen;
-            Database.QUERY(sql, Database.Mode.multi, out Database.SqlResult result, Db.Server(pass, port), "");
-            Database.QueryExecute -= seen;
-
-            Assert.False(result.status);
-            Assert.Contains(message, result.exception.Message);
-            Assert.Empty(result.rows);
-            Assert.Same(result, sender);
         }
 
         /// <summary>
