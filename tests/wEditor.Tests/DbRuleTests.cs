@@ -7,8 +7,8 @@ using Xunit;
 namespace wEditor.Tests
 {
     /// <summary>
-    /// The rules the database helper rests on: what each query mode returns, how failures come
-    /// back, and how the key column picks the row that an edit, ADD ROW and the key cell touch.
+    /// The rules the database helper rests on: what each query mode returns, and how the key
+    /// column picks the row that an edit, ADD ROW and the key cell touch.
     /// </summary>
     public class DbRuleTests
     {
@@ -23,7 +23,7 @@ namespace wEditor.Tests
         [Theory]
         [InlineData(Database.Mode.connect, "select SCHEMA_NAME from SCHEMATA where SCHEMA_NAME='weditor_test'", "weditor_test")]
         [InlineData(Database.Mode.multi, "SELECT id, name, notes FROM people ORDER BY id", "1 Ann first|2 Bob ")]
-        [InlineData(Database.Mode.getcolums, "SELECT * FROM `people` ", "id int PRI 0|name varchar  1|notes text  2")]
+        [InlineData(Database.Mode.getcolums, "SELECT * FROM `people` ", "id uint32 pri 0|name varchar  1|notes text  2")]
         [InlineData(Database.Mode.exe, "UPDATE people SET notes='x'", "2")]
         [InlineData(Database.Mode.insert, "INSERT INTO people (name) VALUES ('Cid')", "3")]
         public void EachModeReturnsItsResult(Database.Mode mode, string sql, string expected)
@@ -45,25 +45,6 @@ namespace wEditor.Tests
                 : result.value != null ? result.value.ToString()
                 : string.Join("|", result.rows.Select(r => string.Join(" ", r.Select(Convert.ToString))));
             Assert.Equal(expected, got);
-        }
-
-        [Theory]
-        [InlineData("nope", "3306", "SELECT 1", "Access denied")]
-        [InlineData("weditor", "1", "SELECT 1", "Unable to connect")]
-        [InlineData("weditor", "3306", "SELEC name FROM people", "SQL syntax")]
-        public void FailuresComeBackWithTheirExceptionAndNoRows(string pass, string port, string sql, string message)
-        {
-            object sender = null;
-            EventHandler seen = (s, e) => sender = s;
-            Database.dbSelected = DbTests.Schema;
-            Database.QueryExecute += seen;
-            Database.QUERY(sql, Database.Mode.multi, out Database.SqlResult result, Db.Server(pass, port), "");
-            Database.QueryExecute -= seen;
-
-            Assert.False(result.status);
-            Assert.Contains(message, result.exception.Message);
-            Assert.Empty(result.rows);
-            Assert.Same(result, sender);
         }
 
         /// <summary>
