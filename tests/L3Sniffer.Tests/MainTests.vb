@@ -11,11 +11,11 @@ Public Class MainTests
 
     ' Runs L3Sniffer as a user would (root, for the capture device). With a sender, it runs in a
     ' network namespace of its own where the host's first address is 127.0.0.1, while the shell
-    ' sends one UDP packet to it every 0.2 s.
+    ' sends one UDP packet to it every 0.2 s; a capture that sees nothing ends after 20 s.
     Private Shared Function Run(ByVal args As String, Optional ByVal withSender As Boolean = False) As String
         Dim script As String = "mono '" & Exe & "' " & args
         If withSender Then
-            script = "ip link set lo up; (for i in $(seq 50); do sleep 0.2; echo probe > /dev/udp/127.0.0.1/9; done) & " & script & "; kill %1"
+            script = "ip link set lo up; (for i in $(seq 50); do sleep 0.2; echo probe > /dev/udp/127.0.0.1/9; done) & timeout 20 " & script & "; kill %1"
         End If
         Dim psi As New ProcessStartInfo(If(withSender, "unshare", "bash"), If(withSender, "-n bash ", "") & "-c """ & script & """")
         psi.UseShellExecute = False
@@ -37,6 +37,9 @@ Public Class MainTests
         Assert.Equal(5, lines.Length)
         Assert.All(lines, Sub(l) Assert.Matches(TextLine, l))
         Assert.All(lines, Sub(l) Assert.StartsWith("000000 45 ", l))
+        ' On loopback only the outgoing copy of each packet counts: none if outgoing packets are missed,
+        ' repeated lines if both copies are printed.
+        Assert.Equal(lines, lines.Distinct())
     End Sub
 
     <Fact>
