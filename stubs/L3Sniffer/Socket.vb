@@ -6,7 +6,6 @@ Imports System.Net
 Imports System.Net.NetworkInformation
 Imports System.Net.Sockets
 Imports System.Runtime.InteropServices
-Imports System.Threading.Tasks
 
 Public Class Socket
     Private Const AF_PACKET As Integer = 17

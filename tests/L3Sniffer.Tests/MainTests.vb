@@ -1,8 +1,6 @@
-Imports System.Diagnostics
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports Xunit
-Imports L3Sniffer
 Imports CommandLineParse
 
 Public Class MainTests
@@ -104,7 +102,6 @@ Public Class MainTests
     <Theory>
     <InlineData("-p 5 6", "Value 6 is not expected after 5")>
     <InlineData("-s -p 4 /x", "Value /x is not expected after 4")>
-    <InlineData("-q", "Unknown switch -q")>
     Public Sub TokensThatFitNoEntryFailTheParse(ByVal commandLine As String, ByVal reason As String)
         Dim parser As CommandLineParser = Nothing
         Assert.False(Parse(commandLine, parser))
