@@ -85,17 +85,17 @@ Public Class Socket
 
     Public Function BeginReceive(ByVal buffer As Byte(), ByVal offset As Integer, ByVal size As Integer, ByVal socketFlags As SocketFlags,
                                  ByVal callback As AsyncCallback, ByVal state As Object) As IAsyncResult
-        Return Task.Run(Function()
-                            Dim packet(size - 1) As Byte
-                            Dim received As Integer, sll(19) As Byte ' struct sockaddr_ll of the frame
-                            ' Only IPv4 frames; loopback shows each packet going out and coming in: keep the outgoing copy.
-                            Do
-                                received = CInt(recvfrom(fd, packet, New IntPtr(size), 0, sll, sll.Length))
-                                If received < 0 Then Throw New SocketException(LastError())
-                            Loop Until BitConverter.ToInt16(sll, 2) = ETH_P_IP AndAlso (BitConverter.ToInt16(sll, 8) <> ARPHRD_LOOPBACK OrElse sll(10) = PACKET_OUTGOING)
-                            Array.Copy(packet, 0, buffer, offset, received)
-                            Return received
-                        End Function)
+        ' Main ends each receive at once with EndReceive, so the packet is read here; no pool thread
+        ' is left that Mono's shutdown would wait for.
+        Dim packet(size - 1) As Byte
+        Dim received As Integer, sll(19) As Byte ' struct sockaddr_ll of the frame
+        ' Only IPv4 frames; loopback shows each packet going out and coming in: keep the outgoing copy.
+        Do
+            received = CInt(recvfrom(fd, packet, New IntPtr(size), 0, sll, sll.Length))
+            If received < 0 Then Throw New SocketException(LastError())
+        Loop Until BitConverter.ToInt16(sll, 2) = ETH_P_IP AndAlso (BitConverter.ToInt16(sll, 8) <> ARPHRD_LOOPBACK OrElse sll(10) = PACKET_OUTGOING)
+        Array.Copy(packet, 0, buffer, offset, received)
+        Return Task.FromResult(received)
     End Function
 
     Public Function EndReceive(ByVal asyncResult As IAsyncResult) As Integer

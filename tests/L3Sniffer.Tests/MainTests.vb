@@ -7,13 +7,17 @@ Public Class MainTests
     Private Shared ReadOnly Exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "L3Sniffer.exe")
     Private Shared ReadOnly TextLine As New Regex("^000000 ([0-9A-F]{2} )+$")
 
-    ' Runs L3Sniffer as a user would (root, for the capture device). With a sender, it runs in a
-    ' network namespace of its own where the host's first address is 127.0.0.1, while the shell
-    ' sends one UDP packet to it every 0.2 s; a capture that sees nothing ends after 20 s.
-    Private Shared Function Run(ByVal args As String, Optional ByVal withSender As Boolean = False) As String
+    ' Runs L3Sniffer as a user would (root, for the capture device). With a target, it runs in a
+    ' network namespace of its own while the shell sends one UDP packet to the target every 0.2 s;
+    ' a capture that sees nothing ends after 20 s. There the host's first address is 127.0.0.1, or,
+    ' for any other target, 198.51.100.1 on a veth link to that target, which carries only the
+    ' packets this machine sends.
+    Private Shared Function Run(ByVal args As String, Optional ByVal target As String = Nothing) As String
         Dim script As String = "mono '" & Exe & "' " & args
+        Dim withSender As Boolean = target IsNot Nothing
         If withSender Then
-            script = "ip link set lo up; (for i in $(seq 50); do sleep 0.2; echo probe > /dev/udp/127.0.0.1/9; done) & timeout 20 " & script & "; kill %1"
+            script = "ip link set lo up; (for i in $(seq 50); do sleep 0.2; echo probe > /dev/udp/" & target & "/9; done) & timeout 20 " & script & "; kill %1"
+            If target <> "127.0.0.1" Then script = "ip link add v0 type veth peer name v1 address 02:00:00:00:00:02; ip link set v0 up; ip link set v1 up; ip addr add 198.51.100.1/24 dev v0; ip neigh add " & target & " lladdr 02:00:00:00:00:02 dev v0; " & script
         End If
         Dim psi As New ProcessStartInfo(If(withSender, "unshare", "bash"), If(withSender, "-n bash ", "") & "-c """ & script & """")
         psi.UseShellExecute = False
@@ -30,23 +34,23 @@ Public Class MainTests
     Public Sub PacketLimitWithFileWritesThatManyPacketsToAnEmptiedFile()
         Dim outfile As String = Path.Combine(Path.GetTempPath(), "l3sniffer-test.txt")
         File.WriteAllText(outfile, "old line" & vbLf)
-        Run("-p 5 -f " & outfile, True)
+        Run("-p 5 -f " & outfile, "127.0.0.1")
         Dim lines As String() = File.ReadAllLines(outfile)
         Assert.Equal(5, lines.Length)
         Assert.All(lines, Sub(l) Assert.Matches(TextLine, l))
         Assert.All(lines, Sub(l) Assert.StartsWith("000000 45 ", l))
-        ' On loopback only the outgoing copy of each packet counts: none if outgoing packets are missed,
-        ' repeated lines if both copies are printed.
+        ' Loopback carries each packet out and in again: each is printed once.
         Assert.Equal(lines, lines.Distinct())
     End Sub
 
     <Fact>
-    Public Sub SecondsLimitEndsTheCaptureAndPrintsToStandardOutput()
+    Public Sub SecondsLimitEndsTheCaptureAndPrintsTheSentPacketsToStandardOutput()
         Dim watch As Stopwatch = Stopwatch.StartNew()
-        Dim lines As String() = Run("-s 2", True).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim lines As String() = Run("-s 2", "198.51.100.2").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.InRange(watch.Elapsed.TotalSeconds, 1, 8)
         Assert.NotEmpty(lines)
         Assert.All(lines, Sub(l) Assert.Matches(TextLine, l))
+        Assert.All(lines, Sub(l) Assert.Contains(" C6 33 64 01 C6 33 64 02 ", l)) ' 198.51.100.1 to 198.51.100.2
     End Sub
 
     <Theory>
