@@ -123,6 +123,7 @@ Public Class JobTests
         Dim StrOtherResults As String = Path.Combine(Install.Folder, "OtherResults")
         Dim StrZip As String = Path.Combine(Install.Folder, "chosen.zip")
         Dim StrShown As String = ""
+        Dim StrShownZip As String = ""
 
         UserSession.Run(
             Sub(Session)
@@ -131,16 +132,20 @@ Public Class JobTests
                                               Options.TbModuleDirectory.Text = StrOtherModules
                                               Options.TbResultsDirectory.Text = StrOtherResults
                                               Options.cbProcessPriority.Text = "Idle"
-                                              Options.TbZipFilename.Text = StrZip
                                           End Sub)
                 Assert.Equal({"Nice-Niceness"}, ItemTexts(Main))
-                'Opened again and left as shown
-                SetOptions(Session, Main, Sub(Options) StrShown = Options.TbResultsDirectory.Text)
+                'Opened again: the zip follows the results folder; then a zip name of the user's own
+                SetOptions(Session, Main, Sub(Options)
+                                              StrShown = Options.TbResultsDirectory.Text
+                                              StrShownZip = Options.TbZipFilename.Text
+                                              Options.TbZipFilename.Text = StrZip
+                                          End Sub)
                 Main.SelectFastScan()
                 Main.BtnRun.PerformClick()
             End Sub)
 
         Assert.Equal(StrOtherResults, StrShown)
+        Assert.StartsWith(StrOtherResults & "\", StrShownZip)
         Assert.Equal("19", File.ReadAllText(Path.Combine(Install.RunFolder, "Nice", "nice.txt")).Trim())
         Assert.StartsWith(Path.Combine(StrOtherResults, Environment.MachineName), Install.RunFolder)
         Assert.True(File.Exists(StrZip))

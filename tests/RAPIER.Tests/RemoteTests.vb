@@ -102,6 +102,30 @@ Public Class RemoteTests
         Assert.False(BolOnlineCheck)
     End Sub
 
+    <Theory>
+    <InlineData(False, 0)>
+    <InlineData(True, 1)>
+    Public Sub RemoteRun_PassesTheInteractiveSwitchOnlyWhenTicked(ByVal BolInteractive As Boolean, ByVal IntSwitches As Integer)
+        Dim Install As TestInstall = NewRemoteInstall()
+        Install.AddModule("Quick", "Fast")
+        StrSelectMode = "Fast"
+        BolRemoteRunInteractive = BolInteractive
+        'In place of RemoteExec: a script that writes down its arguments, one a line
+        Dim StrTool As String = Path.Combine(Install.Folder, "tools", "RemoteExec.exe")
+        File.WriteAllText(StrTool, "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > ""$0.args""" & vbLf)
+        Process.Start("chmod", "+x """ & StrTool & """").WaitForExit()
+
+        UserSession.Run(
+            Sub(Session)
+                Dim Main As FrmMain = Session.StartMainForm()
+                Session.OnTick = Sub() FillRemoteAuth("audited-host", "pw", "")
+                Main.CbRemote.Checked = True
+                Main.BtnRun.PerformClick()
+            End Sub)
+
+        Assert.Equal(IntSwitches, File.ReadAllLines(StrTool & ".args").Count(Function(L) L = "/i"))
+    End Sub
+
     'An install with the RemoteExec stand-in in its tools folder and a folder for the remote systems
     Private Shared Function NewRemoteInstall() As TestInstall
         Dim Install As New TestInstall

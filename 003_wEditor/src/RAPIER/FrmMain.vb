@@ -697,7 +697,7 @@ Public Class FrmMain
 
                         Call GenerateRemotePackage(StrSelectedModules, StrCommandLineOptions)
 
-                        StrRemoteRunString = StrToolsDirectory & "\RemoteExec.exe " & QuoteArgument(StrRemoteSystemName) & " /c " & """" & StrRAPIERRemoteEXEFile & """ /u " & QuoteArgument(StrRemoteUserName) & " /p " & QuoteArgument(StrRemotePassword) & " /w C:\temp /i"
+                        StrRemoteRunString = StrToolsDirectory & "\RemoteExec.exe " & QuoteArgument(StrRemoteSystemName) & " /c " & """" & StrRAPIERRemoteEXEFile & """ /u " & QuoteArgument(StrRemoteUserName) & " /p " & QuoteArgument(StrRemotePassword) & " /w C:\temp"
 
                         If BolRemoteRunInteractive = True Then
                             StrRemoteRunString = StrRemoteRunString & " /i"
@@ -952,7 +952,7 @@ Public Class FrmMain
 
                                 UpdateStatus("Checking date and size of " & StrRemoteInstalledFilename)
 
-                                If FileDate(StrLocalInstalledFilename) = StrVersionDateSizeArray(1) Or TestDSTBug(FileDate(StrLocalInstalledFilename), StrVersionDateSizeArray(1)) = True And FileSize(StrLocalInstalledFilename) = StrVersionDateSizeArray(2) Then
+                                If (FileDate(StrLocalInstalledFilename) = StrVersionDateSizeArray(1) Or TestDSTBug(FileDate(StrLocalInstalledFilename), StrVersionDateSizeArray(1)) = True) And FileSize(StrLocalInstalledFilename) = StrVersionDateSizeArray(2) Then
                                     WriteLineToLogFile(StrRemoteInstalledFilename & " is up to date, no need to update")
                                 Else
                                     BolModuleUpdate = True

@@ -31,7 +31,7 @@ Public Class FrmOptions
         ' If this changes the check state, CheckedChanged runs before the lines below set the
         ' enabled states.
         CbAutoZipResults.Checked = BolZIPResults
-        If BolOnline Then
+        If BolOnline And BolZIPResults Then
             CbAutoUploadResults.Enabled = True
             CbAutoUploadResults.Checked = BolUploadResults
             TbUploadURL.Enabled = True
@@ -83,10 +83,12 @@ Public Class FrmOptions
         If StrResultsDirectory <> TbResultsDirectory.Text Then
             StrResultsDirectory = TbResultsDirectory.Text
             StrLogDirectory = StrResultsDirectory + "\" + StrMachineNameDateTimeAtLaunch
+            Dim BolZipFilenameUnedited As Boolean = (TbZipFilename.Text = StrRAPIERZipFile)
             ' The launch stamp may hold a backslash, which would make the zip a subfolder; e.g.
             ' "PC1\run" becomes "PC1-run.zip".
             StrRAPIERZipFile = StrResultsDirectory + "\" _
             + Replace(StrMachineNameDateTimeAtLaunch, "\", "-") + ".zip"
+            If BolZipFilenameUnedited Then TbZipFilename.Text = StrRAPIERZipFile
             StrRAPIERLogFile = StrLogDirectory + "\" + "RAPIER.log"
             WriteLineToLogFile("Changed RAPIER Results directory to " + StrLogDirectory)
             If Not DirectoryExists(StrLogDirectory) Then
@@ -103,7 +105,7 @@ Public Class FrmOptions
             StrProcessPriority = cbProcessPriority.Text
             WriteLineToLogFile("Changed RAPIER Module Priority to " + StrProcessPriority)
         End If
-        ' When offline, Load forces this box unchecked, so OK turns upload off.
+        ' When offline or not zipping, Load forces this box unchecked, so OK turns upload off.
         If BolUploadResults <> CbAutoUploadResults.Checked Then
             BolUploadResults = CbAutoUploadResults.Checked
             WriteLineToLogFile("Auto Upload Results Changed to " + CStr(BolUploadResults))
