@@ -67,7 +67,10 @@ Module Main
                             ' Output is appended line by line, so an existing file is removed
                             ' first to start each run empty.
                             If FileExists(Outfile) Then
-                                FileDelete(Outfile)
+                                If Not FileDelete(Outfile) Then
+                                    Console.WriteLine("Reason: " & Outfile & " could not be deleted")
+                                    End
+                                End If
                             End If
                         End If
                     End If
