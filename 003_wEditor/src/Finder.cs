@@ -93,6 +93,7 @@ public class Finder
    {
       
        if (FindMode == FindMode.START) { 
+           this.editor = editor;
            CreateResult( _tfind );
            selectNextResult();
         
@@ -122,7 +123,7 @@ public class Finder
              string replaceText = docText.Substring(_lastfoundresult.StartIndex, distance);
              // The pattern runs only on the matched substring, so group references in the
              // replacement resolve against this one match.
-             replaceText = System.Text.RegularExpressions.Regex.Replace(replaceText, _tfind, _trepla);
+             replaceText = CompileRegEx(_tfind).Replace(replaceText, _trepla);
              docText = docText.Remove(_lastfoundresult.StartIndex, distance);
              docText = docText.Insert(_lastfoundresult.StartIndex, replaceText);
              ok = replaceText.Length - distance;
@@ -273,9 +274,10 @@ public class Finder
                                                 System.Text.RegularExpressions.Regex.Escape(_tfind),
                        match=>{
                            matchCount++;
-                           return match.Result(_trepla);
+                           return _trepla;
                        }                      
                        , System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+                   resetFind();
                    return matchCount;
                }
                else
@@ -283,6 +285,7 @@ public class Finder
                    // The old text is kept so the count comes from the text before replacement.
                    string _oldText = editor.Text;
                    editor.Text = editor.Text.Replace(_tfind, _trepla);
+                   resetFind();
                    return TimesCount(_oldText, _tfind);
                }
                
@@ -464,7 +467,7 @@ public class FindResult
             }
             set
             {
-                direction = value == FindDirection.UP ? 1 : -1;
+                direction = value == FindDirection.DOWN ? 1 : -1;
             }
         }
 

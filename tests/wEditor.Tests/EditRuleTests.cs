@@ -29,12 +29,22 @@ namespace wEditor.Tests
         [InlineData("x1 y22", "([0-9]+)", "<$1>", true, false, "x<1> y<22>", 2)]
         [InlineData("Ab ab", "[a-z]b", "-", true, false, "Ab -", 1)]
         [InlineData("Ab ab", "[a-z]b", "-", true, true, "- -", 2)]
+        [InlineData("a+b A+B", "a+b", "$0!", false, true, "$0! $0!", 2)]
         public void ReplaceAllCountsAndReplaces(string text, string find, string replace, bool regex, bool ignoreCase, string result, int count)
         {
             Scintilla editor = new Scintilla { Text = text };
             Finder finder = new Finder { UseRegularexp = regex, IgnoreCase = ignoreCase };
+            finder.Find(find, editor);
             Assert.Equal(count, finder.ReplaceAll(find, replace, editor));
             Assert.Equal(result, editor.Text);
+            // The next Find starts over on the new text, as a fresh finder would.
+            Assert.Equal(new Finder { UseRegularexp = regex, IgnoreCase = ignoreCase }.Find(find, editor), finder.Find(find, editor));
+
+            // Replacing one match, with no Find before it, changes the first match only.
+            Scintilla one = new Scintilla { Text = text };
+            new Finder { UseRegularexp = regex, IgnoreCase = ignoreCase }.ReplaceONE(find, replace, one);
+            Assert.Equal(count == 1, one.Text == result);
+            Assert.Equal(count == 0, one.Text == text);
         }
 
         [Theory]
