@@ -60,7 +60,12 @@ namespace wEditor.Tests
             Ui.Get<Button>(window, "repall").PerformClick();
             Assert.Equal("Replaced 2 times", Ui.Get<ToolStripStatusLabel>(window, "toolSlab").Text);
             Assert.Equal("<p><Cat> fox <CAT> dog</p>", editor.Text);
-            window.Hide();
+            Ui.Click(form, "FindButton");
+            Assert.True(window.Visible);
+            editor.SetSel(0, 0);
+            window.Close();
+            Assert.False(window.Visible);
+            Assert.Equal(0, editor.SelectionEnd);
             Close(form);
         }
 

@@ -59,8 +59,7 @@ namespace wEditor
         }
         protected override void OnDeactivate(EventArgs e)
         {
-            // ShowSet checks for exactly 0.36 to tell "faded but visible", so change both values
-            // together.
+            // Faded while inactive; OnActivated and ShowSet restore 0.96.
             Opacity = 0.36;
             base.OnDeactivate(e);
         }
@@ -175,7 +174,7 @@ namespace wEditor
 
         protected override void OnVisibleChanged(EventArgs e)
         {
-            if (tofind.Text != "")
+            if (Visible && tofind.Text != "")
             {
                 finder.resetFind();
                 toolSlab.Text = finder.Find(tofind.Text, editor);
@@ -247,7 +246,7 @@ namespace wEditor
                 Opacity = 0.96;
             }
             else{
-                if (Opacity == 0.36 && Visible)
+                if (Visible)
                 {
                     Opacity = 0.96;  
                     tofind.Focus();
