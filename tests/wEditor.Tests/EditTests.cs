@@ -81,6 +81,13 @@ namespace wEditor.Tests
             Assert.Equal("<DIV><P> Hi </P><BR></DIV>", editor.Text);
             Ui.Click(form, "SmallCaps");
             Assert.Equal("<div><p> Hi </p><br></div>", editor.Text);
+
+            // Collecting the script and PHP blocks without reformatting them.
+            Func<string, int[]> starts = name => ((System.Collections.IEnumerable)typeof(Form1).GetMethod(name, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance, null, new[] { typeof(bool) }, null)
+                .Invoke(form, new object[] { false })).Cast<object>().Select(b => (int)b.GetType().GetProperty("_start").GetValue(b)).ToArray();
+            editor.Text = "<script type=\"text/javascript\">x();</script>\n<?php\nx();\n?>";
+            Assert.Equal(new[] { 31 }, starts("BeaJSBLOCK"));
+            Assert.Equal(new[] { 45 }, starts("BeaPHPBLOCK"));
             Close(form);
         }
 
@@ -88,6 +95,10 @@ namespace wEditor.Tests
         [InlineData("b.css", "a{color:red;margin:0}b{x:1}", "a{|\tcolor:red;|margin:0}|b{|x:1}")]
         [InlineData("b.js", "function f(a){if(a){return 1;}return 2;}", "function f(a){|\tif(a){|\t\treturn 1;|\t}return 2;|}")]
         [InlineData("b.php", "<?php\nfunction f($a){if($a){return 1;}return 2;}\n?>", "<?php|\t function f($a){|\t\tif($a){|\t\t\treturn 1;|\t\t}|\t\treturn 2;|\t}|?>")]
+        [InlineData("c.html", "<b><b><b><b><SCRIPT type=\"text/javascript\">x();</SCRIPT></b></b></b></b>", "<b>|\t<b>|\t\t<b>|\t\t\t<b>|\t\t\t\t<SCRIPT type=\"text/javascript\">x();|</SCRIPT>|\t\t\t</b>|\t\t</b>|\t</b>|</b>")]
+        [InlineData("d.html", "<div><style type=\"text/css\" media=\"all\">\na{color:red}\n</style></div>", "<div>|\t<style type=\"text/css\" media=\"all\">|\t\t\t\t\t\ta{|\t\t\t\t\t\tcolor:red}|</style>|</div>")]
+        [InlineData("e.html", "<div><style>p{x:1}</style><style type=\"text/css\">\na{color:red}\n</style></div>", "<div>|\t<style>p{x:1}</style>|\t<style type=\"text/css\">|\t\t\t\ta{|\t\t\t\tcolor:red}|</style>|</div>")]
+        [InlineData("f.html", "<?xml version=\"1.0\"?>\n<div>\n<?php\nif($a){x();}\n?></div>", "<?xml version=\"1.0\"?>|<div>|\t<?php|\t if($a){|\t\tx();|\t}|?>|</div>")]
         public void BeautifyCssJsAndPhp(string name, string text, string lines)
         {
             Form1 form;

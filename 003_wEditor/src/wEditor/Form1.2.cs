@@ -436,17 +436,16 @@ namespace wEditor
 
 			foreach (Line item in editor.Lines)
 			{
-				string nn = item.Text.Replace('"', '|').Replace(" ", "");
 				if (item.Text.Contains("<style type"))
 				{
-					// The offset comes from nn, where quotes became '|' and spaces were removed,
-					// so it lines up with the raw line only if no spaces come before the '>'.
-					startpos = item.Position + nn.IndexOf("|>") + 3;
-					padding = nn.IndexOf("|>") + 3;
+					// The block starts just after the '>' that closes the style tag.
+					startpos = item.Position + item.Text.IndexOf('>', item.Text.IndexOf("<style type")) + 1;
+					padding = startpos - item.Position;
 					starline = item.Position;
 				}
 
-				if (item.Text.Contains("style>"))
+				// A closing style tag with no typed opening tag before it is ignored.
+				if (item.Text.Contains("style>") && startpos != -1)
 				{
 					endpos = item.Position + item.Text.IndexOf("</") - 1;
 					endline = item.Position;
@@ -488,12 +487,9 @@ namespace wEditor
 				var textonly = item.Text.Replace('"', '|').Replace(" ", "").ToLower();
 				if (textonly.Contains("javascript|>"))
 				{
-					// The index is taken from the raw line while the match was made on the
-					// lowered, space-free copy, so it is -1 unless the raw text already has that
-					// exact form.
-					startpos = item.Position + item.Text.IndexOf("javascript|>") + 12;
+					startpos = item.Position + item.Text.IndexOf('>', item.Text.ToLower().IndexOf("javascript")) + 1;
 					starline = item.Position;
-					padding = item.Text.IndexOf("javascript|>") + 12;
+					padding = startpos - item.Position;
 				}
 
 				if (textonly.Contains("</script>"))
@@ -501,7 +497,7 @@ namespace wEditor
 					// A closing script tag with no opening marker before it is ignored.
 					if (startpos != -1)
 					{
-						endpos = item.Position + item.Text.IndexOf("</script>");
+						endpos = item.Position + item.Text.ToLower().IndexOf("</script>");
 						endline = item.Position;
 					}
 				}
@@ -538,16 +534,16 @@ namespace wEditor
 				var textonly = item.Text.Replace('"', '|').Replace(" ", "").ToLower();
 				if (textonly.Contains("javascript|>"))
 				{
-					startpos = item.Position + item.Text.IndexOf("javascript|>") + 12;
+					startpos = item.Position + item.Text.IndexOf('>', item.Text.ToLower().IndexOf("javascript")) + 1;
 					starline = item.Position;
-					padding = item.Text.IndexOf("javascript|>") + 12;
+					padding = startpos - item.Position;
 				}
 
 				if (textonly.Contains("</script>"))
 				{
 					if (startpos != -1)
 					{
-						endpos = item.Position + item.Text.IndexOf("</script>");
+						endpos = item.Position + item.Text.ToLower().IndexOf("</script>");
 						endline = item.Position;
 					}
 				}
@@ -640,9 +636,7 @@ namespace wEditor
 
 			foreach (Line item in editor.Lines)
 			{
-				// This overload only considers lines that have an opening PHP tag and no closing
-				// tag on the same line, so endpos is never set here and no block is collected.
-				if (item.Text.Contains("<?php") && !item.Text.Contains("?>"))
+				if (item.Text.Contains("<?php") || item.Text.Contains("?>"))
 				{
 					if (item.Text.Contains("<?php"))
 					{
@@ -651,7 +645,8 @@ namespace wEditor
 						padding = item.Text.IndexOf("<?php") + 6;
 					}
 
-					if (item.Text.Contains("?>"))
+					// A closing tag with no opening tag before it, as in "<?xml ...?>", is ignored.
+					if (item.Text.Contains("?>") && startpos != -1)
 					{
 						endpos = item.Position + item.Text.IndexOf("?>");
 						endline = item.Position;
@@ -702,7 +697,8 @@ namespace wEditor
 						padding = item.Text.IndexOf("<?php") + 6;
 					}
 
-					if (item.Text.Contains("?>"))
+					// A closing tag with no opening tag before it, as in "<?xml ...?>", is ignored.
+					if (item.Text.Contains("?>") && startpos != -1)
 					{
 						endpos = item.Position + item.Text.IndexOf("?>");
 						endline = item.Position;
