@@ -869,8 +869,9 @@ namespace wEditor
 				browser.Start();
 				WindowState = FormWindowState.Minimized;
 			}
-			catch (Exception)
+			catch (Exception ex)
 			{
+				MessageBox.Show(this, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
 			}
 		}
 
@@ -950,6 +951,7 @@ namespace wEditor
 			Bitmap bitmap = new Bitmap(PanelEditor.ClientSize.Width, PanelEditor.ClientSize.Height);
 			PanelEditor.DrawToBitmap(bitmap, PanelEditor.ClientRectangle);
 			bitmap.Save(nm, ImageFormat.Jpeg);
+			bitmap.Dispose();
 		}
 		private void CleanDrawING()
 		{
@@ -1094,7 +1096,10 @@ namespace wEditor
 			g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic;
 			Rectangle rectangle = PanelEditor.RectangleToScreen(PanelEditor.ClientRectangle);
 			g.CopyFromScreen(rectangle.Left, rectangle.Top, 0, 0, rectangle.Size);
-			g.DrawString("Rapier Editor", new System.Drawing.Font("Arial", 16), new SolidBrush(Color.DarkCyan), new System.Drawing.PointF(30, 20));
+			using (var font = new System.Drawing.Font("Arial", 16))
+			using (var brush = new SolidBrush(Color.DarkCyan))
+				g.DrawString("Rapier Editor", font, brush, new System.Drawing.PointF(30, 20));
+			g.Dispose();
 			// A JPEG codec is found with the same GUID comparison as in GetEncoder.
 			ImageCodecInfo jpgEncoder = ImageCodecInfo.GetImageDecoders().First(c => c.FormatID == System.Drawing.Imaging.ImageFormat.Jpeg.Guid);
 			var myEncoder = System.Drawing.Imaging.Encoder.Quality;
@@ -1109,6 +1114,8 @@ namespace wEditor
 			save.Filter = "Jpg File|*.jpg";
 			if (save.ShowDialog() == DialogResult.OK)
 				ImageG.Save(save.FileName, jpgEncoder, myEncoderParameters);
+			save.Dispose();
+			ImageG.Dispose();
 		}
 
 		private void WebEditorShow_Click(object sender, EventArgs e)
