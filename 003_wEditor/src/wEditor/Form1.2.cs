@@ -436,17 +436,16 @@ namespace wEditor
 
 			foreach (Line item in editor.Lines)
 			{
-				string nn = item.Text.Replace('"', '|').Replace(" ", "");
 				if (item.Text.Contains("<style type"))
 				{
-					// The offset comes from nn, where quotes became '|' and spaces were removed,
-					// so it lines up with the raw line only if no spaces come before the '>'.
-					startpos = item.Position + nn.IndexOf("|>") + 3;
-					padding = nn.IndexOf("|>") + 3;
+					// The block starts just after the '>' that closes the style tag.
+					startpos = item.Position + item.Text.IndexOf('>', item.Text.IndexOf("<style type")) + 1;
+					padding = startpos - item.Position;
 					starline = item.Position;
 				}
 
-				if (item.Text.Contains("style>"))
+				// A closing style tag with no typed opening tag before it is ignored.
+				if (item.Text.Contains("style>") && startpos != -1)
 				{
 					endpos = item.Position + item.Text.IndexOf("</") - 1;
 					endline = item.Position;
@@ -488,12 +487,9 @@ namespace wEditor
 				var textonly = item.Text.Replace('"', '|').Replace(" ", "").ToLower();
 				if (textonly.Contains("javascript|>"))
 				{
-					// The index is taken from the raw line while the match was made on the
-					// lowered, space-free copy, so it is -1 unless the raw text already has that
-					// exact form.
-					startpos = item.Position + item.Text.IndexOf("javascript|>") + 12;
+					startpos = item.Position + item.Text.IndexOf('>', item.Text.ToLower().IndexOf("javascript")) + 1;
 					starline = item.Position;
-					padding = item.Text.IndexOf("javascript|>") + 12;
+					padding = startpos - item.Position;
 				}
 
 				if (textonly.Contains("</script>"))
@@ -501,7 +497,7 @@ namespace wEditor
 					// A closing script tag with no opening marker before it is ignored.
 					if (startpos != -1)
 					{
-						endpos = item.Position + item.Text.IndexOf("</script>");
+						endpos = item.Position + item.Text.ToLower().IndexOf("</script>");
 						endline = item.Position;
 					}
 				}
@@ -538,16 +534,16 @@ namespace wEditor
 				var textonly = item.Text.Replace('"', '|').Replace(" ", "").ToLower();
 				if (textonly.Contains("javascript|>"))
 				{
-					startpos = item.Position + item.Text.IndexOf("javascript|>") + 12;
+					startpos = item.Position + item.Text.IndexOf('>', item.Text.ToLower().IndexOf("javascript")) + 1;
 					starline = item.Position;
-					padding = item.Text.IndexOf("javascript|>") + 12;
+					padding = startpos - item.Position;
 				}
 
 				if (textonly.Contains("</script>"))
 				{
 					if (startpos != -1)
 					{
-						endpos = item.Position + item.Text.IndexOf("</script>");
+						endpos = item.Position + item.Text.ToLower().IndexOf("</script>");
 						endline = item.Position;
 					}
 				}
@@ -640,9 +636,7 @@ namespace wEditor
 
 			foreach (Line item in editor.Lines)
 			{
-				// This overload only considers lines that have an opening PHP tag and no closing
-				// tag on the same line, so endpos is never set here and no block is collected.
-				if (item.Text.Contains("<?php") && !item.Text.Contains("?>"))
+				if (item.Text.Contains("<?php") || item.Text.Contains("?>"))
 				{
 					if (item.Text.Contains("<?php"))
 					{
@@ -651,7 +645,8 @@ namespace wEditor
 						padding = item.Text.IndexOf("<?php") + 6;
 					}
 
-					if (item.Text.Contains("?>"))
+					// A closing tag with no opening tag before it, as in "<?xml ...?>", is ignored.
+					if (item.Text.Contains("?>") && startpos != -1)
 					{
 						endpos = item.Position + item.Text.IndexOf("?>");
 						endline = item.Position;
@@ -702,7 +697,8 @@ namespace wEditor
 						padding = item.Text.IndexOf("<?php") + 6;
 					}
 
-					if (item.Text.Contains("?>"))
+					// A closing tag with no opening tag before it, as in "<?xml ...?>", is ignored.
+					if (item.Text.Contains("?>") && startpos != -1)
 					{
 						endpos = item.Position + item.Text.IndexOf("?>");
 						endline = item.Position;
@@ -873,8 +869,9 @@ namespace wEditor
 				browser.Start();
 				WindowState = FormWindowState.Minimized;
 			}
-			catch (Exception)
+			catch (Exception ex)
 			{
+				MessageBox.Show(this, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
 			}
 		}
 
@@ -954,6 +951,7 @@ namespace wEditor
 			Bitmap bitmap = new Bitmap(PanelEditor.ClientSize.Width, PanelEditor.ClientSize.Height);
 			PanelEditor.DrawToBitmap(bitmap, PanelEditor.ClientRectangle);
 			bitmap.Save(nm, ImageFormat.Jpeg);
+			bitmap.Dispose();
 		}
 		private void CleanDrawING()
 		{
@@ -1098,7 +1096,10 @@ namespace wEditor
 			g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic;
 			Rectangle rectangle = PanelEditor.RectangleToScreen(PanelEditor.ClientRectangle);
 			g.CopyFromScreen(rectangle.Left, rectangle.Top, 0, 0, rectangle.Size);
-			g.DrawString("Rapier Editor", new System.Drawing.Font("Arial", 16), new SolidBrush(Color.DarkCyan), new System.Drawing.PointF(30, 20));
+			using (var font = new System.Drawing.Font("Arial", 16))
+			using (var brush = new SolidBrush(Color.DarkCyan))
+				g.DrawString("Rapier Editor", font, brush, new System.Drawing.PointF(30, 20));
+			g.Dispose();
 			// A JPEG codec is found with the same GUID comparison as in GetEncoder.
 			ImageCodecInfo jpgEncoder = ImageCodecInfo.GetImageDecoders().First(c => c.FormatID == System.Drawing.Imaging.ImageFormat.Jpeg.Guid);
 			var myEncoder = System.Drawing.Imaging.Encoder.Quality;
@@ -1113,6 +1114,8 @@ namespace wEditor
 			save.Filter = "Jpg File|*.jpg";
 			if (save.ShowDialog() == DialogResult.OK)
 				ImageG.Save(save.FileName, jpgEncoder, myEncoderParameters);
+			save.Dispose();
+			ImageG.Dispose();
 		}
 
 		private void WebEditorShow_Click(object sender, EventArgs e)
