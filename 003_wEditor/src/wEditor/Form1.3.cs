@@ -500,7 +500,7 @@ namespace wEditor
                     string title = @"<title>(.*)</title>";
                     string h1 = @"<h1(.*)>(.*)</h1>";
                     string h2 = @"<h2(.*)>(.*)</h2>";
-                    string links = @"<a(.*)>(.*)</a>";
+                    string links = @"<a(.*?)>(.*?)</a>";
                     string meta = @"<meta[\s]+[^>]*?name[\s]?=[\s\""\']+(.*?)[\s\""\']+content[\s]?=[\s\""\']+(.*?)[\""\']+.*?>";
                     string IDS = @"<(.*) id=[\s\""\']+(.*?)[\s\""\']";
                     TextBlock _block = new TextBlock(0, 0);
@@ -575,9 +575,8 @@ namespace wEditor
                     Match m2 = Regex.Match(txt, title, RegexOptions.IgnoreCase);
                     if (m2.Success)
                     {
-                        // The length is measured on the whole match, so the <title> and </title>
-                        // tags count toward the 50–60 limit.
-                        string title_text = m2.Value;
+                        // Only the text between the title tags counts toward the 50–60 limit.
+                        string title_text = m2.Groups[1].Value;
                         string outresult = "";
                         if (title_text.Length > 60) outresult = "Title should be 50-60 char, this is: " + title_text.Length.ToString();
                         if (title_text.Length < 50) outresult = "Title should be 50-60 char, this is: " + title_text.Length.ToString();
@@ -774,7 +773,7 @@ namespace wEditor
         private void SeoSolve()
         {
             string images = @"<img.+?src=[\""'](.+?)[\""'].*?>";
-            string links = @"<a(.*)>(.*)</a>";
+            string links = @"<a(.*?)>(.*?)</a>";
             MatchCollection _links = Regex.Matches(editor.Text, links, RegexOptions.IgnoreCase | RegexOptions.Multiline);
             // Every replacement changes the text length, so later match positions, which were
             // taken from the text before the edits, are shifted by the running total. Example:
