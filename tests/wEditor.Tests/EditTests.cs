@@ -120,6 +120,11 @@ namespace wEditor.Tests
             editor.Text = "";
             Ui.Click(form, "textEmail");
             Assert.Equal("<a href=\"mailto:me@example.com\">me@example.com</a>", editor.Text);
+
+            Ui.OnDialog(d => { d.Controls.OfType<TextBox>().First().Text = "https://example.com/"; Ui.Press(d, "OK"); });
+            editor.Text = "";
+            Ui.Click(form, "textLINK");
+            Assert.Equal("<a href=\"https://example.com/\">https://example.com/</a>", editor.Text);
             Close(form);
         }
 

@@ -413,8 +413,8 @@ namespace wEditor
                 {
                     if (TXTUTILS.PromptText("Inserisci Link", txt, out txt) == DialogResult.OK)
                     {
-                        // The link text is the selection, which is empty on this path.
-                        editor.ReplaceSelectionACTION("<a href=\"" + txt + "\">" + editor.SelectedText + "</a>");
+                        // With nothing selected, the address is also the link text.
+                        editor.ReplaceSelectionACTION("<a href=\"" + txt + "\">" + txt + "</a>");
                     }
                 }
                 else
