@@ -964,8 +964,7 @@ namespace wEditor
         /// </summary>
         private void eReSync(bool html_editor)
         {
-            // editor is dereferenced here before the null check on the next level.
-            if (editor.TsFile.Filemode == TsFile.eFileMode.DATABASE)
+            if (editor != null && editor.TsFile.Filemode == TsFile.eFileMode.DATABASE)
             {
 
                 if (editor != null)
@@ -1007,7 +1006,8 @@ namespace wEditor
             {
                 using (StreamReader reader = process.StandardOutput)
                 {
-                    string errors = process.StandardError.ReadToEnd();
+                    // Standard error is drained alongside, so neither full pipe can block the child.
+                    var errors = process.StandardError.ReadToEndAsync();
                     string result = reader.ReadToEnd();
                     return result;
                 }
