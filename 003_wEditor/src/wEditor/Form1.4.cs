@@ -53,6 +53,7 @@ namespace wEditor
 					runprocess.StartInfo.RedirectStandardOutput = true;
 					runprocess.Start();
 					string output = runprocess.StandardOutput.ReadToEnd();
+					runprocess.Dispose();
 					// Success is detected only by this substring in php's output; any other output
 					// is parsed as errors.
 					if (output.Contains("No syntax errors"))
@@ -70,7 +71,7 @@ namespace wEditor
 							// gives "A (b )".
 							if (ui.Trim() != "") if (perror == "") perror = ui.Split(')')[0] + " )";
 
-							if (ui.Contains("line"))
+							if (ui.Contains("on line"))
 							{
 								var p = ui.Split(' ');
 								var num = Convert.ToInt32(p.Last()) * 1;
@@ -220,6 +221,7 @@ namespace wEditor
 				Image image = Image.FromFile(d.FileName);
 				string res = ImageToBase64(image, GetIMF(image));
 				string imagefrmt = imageFormat(image);
+				image.Dispose();
 				// The MIME type and the encoding both come from RawFormat. An unrecognised format
 				// is re-encoded as JPEG and labelled image/jpeg, so label and bytes match.
 				string frp = $"data:{imagefrmt};base64,{res}";
@@ -233,6 +235,7 @@ namespace wEditor
 			FileStream fs = new FileStream(filename, FileMode.Open, FileAccess.Read);
 			byte[] filebytes = new byte[fs.Length];
 			fs.Read(filebytes, 0, Convert.ToInt32(fs.Length));
+			fs.Close();
 			// The MIME type is always image/png, whatever the file holds.
 			return "data:image/png;base64," + Convert.ToBase64String(filebytes, Base64FormattingOptions.None);
 		}
@@ -273,12 +276,11 @@ namespace wEditor
 		{
 			// Convert base 64 string to byte[]
 			byte[] imageBytes = Convert.FromBase64String(base64String);
-			// Convert byte[] to Image
-			using (var ms = new MemoryStream(imageBytes, 0, imageBytes.Length))
-			{
-				Image image = Image.FromStream(ms, true);
-				return image;
-			}
+			// Convert byte[] to Image. The stream is left open, because the image reads from it for
+			// as long as the image lives.
+			var ms = new MemoryStream(imageBytes, 0, imageBytes.Length);
+			Image image = Image.FromStream(ms, true);
+			return image;
 		}
 
 		public string ImageToBase64(Image image, System.Drawing.Imaging.ImageFormat format)
@@ -522,6 +524,8 @@ namespace wEditor
 			else
 			{
 				splitContainer5.Panel1Collapsed = false;
+				splitContainer2.Panel2Collapsed = false;
+				Settings.Default.HtmlEditorClosed = false;
 				Settings.Default.snipanelstatus = false;
 				toolFSC.Tag = null;
 				splitContainer6.Panel2Collapsed = false;

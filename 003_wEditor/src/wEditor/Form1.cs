@@ -603,6 +603,7 @@ namespace wEditor
                     // ReadToEnd blocks the UI thread until the tool closes its output stream, so a
                     // long-running tool freezes the editor until then.
                     string output = proc.StandardOutput.ReadToEnd();
+                    proc.Dispose();
                     // Wrapping the replacement in one undo action lets a single undo restore the
                     // text as it was before the tool ran.
                     editor.BeginUndoAction();
