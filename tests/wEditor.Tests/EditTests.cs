@@ -178,7 +178,7 @@ namespace wEditor.Tests
         public void SeoAnalyzerReportsAndCorrects()
         {
             Form1 form;
-            Scintilla editor = Open(out form, "seo.html", "<h1 id=\"a\">T</h1>\n<p id=\"a\">x</p>\n<a href=\"/y\" title=\"Y\">Y</a> <a href=\"/x\">Home</a>\n<img src=\"my_red-car.jpg\">\n<title>A page title that is some fifty-five characters long</title>");
+            Scintilla editor = Open(out form, "seo.html", "<h1 id=\"a\">T</h1>\n<p id=\"a\">x</p>\n<a href=\"/y\" title=\"Y\">Y</a> <a href=\"/x\">Home</a>\n<img src=\"my_red-car.jpg\">\n<title>A page title that is some fifty-two characters long.</title>");
             Ui.Click(form, "SeoAnalys");
             string[] report = Ui.Get<ListBox>(form, "listBox1").Items.Cast<object>().Select(i => i.ToString()).ToArray();
             Assert.Contains("ID a IS DUPLICATED", report);
