@@ -413,8 +413,8 @@ namespace wEditor
                 {
                     if (TXTUTILS.PromptText("Inserisci Link", txt, out txt) == DialogResult.OK)
                     {
-                        // The link text is the selection, which is empty on this path.
-                        editor.ReplaceSelectionACTION("<a href=\"" + txt + "\">" + editor.SelectedText + "</a>");
+                        // With nothing selected, the address is also the link text.
+                        editor.ReplaceSelectionACTION("<a href=\"" + txt + "\">" + txt + "</a>");
                     }
                 }
                 else
@@ -500,7 +500,7 @@ namespace wEditor
                     string title = @"<title>(.*)</title>";
                     string h1 = @"<h1(.*)>(.*)</h1>";
                     string h2 = @"<h2(.*)>(.*)</h2>";
-                    string links = @"<a(.*)>(.*)</a>";
+                    string links = @"<a(.*?)>(.*?)</a>";
                     string meta = @"<meta[\s]+[^>]*?name[\s]?=[\s\""\']+(.*?)[\s\""\']+content[\s]?=[\s\""\']+(.*?)[\""\']+.*?>";
                     string IDS = @"<(.*) id=[\s\""\']+(.*?)[\s\""\']";
                     TextBlock _block = new TextBlock(0, 0);
@@ -575,9 +575,8 @@ namespace wEditor
                     Match m2 = Regex.Match(txt, title, RegexOptions.IgnoreCase);
                     if (m2.Success)
                     {
-                        // The length is measured on the whole match, so the <title> and </title>
-                        // tags count toward the 50–60 limit.
-                        string title_text = m2.Value;
+                        // Only the text between the title tags counts toward the 50–60 limit.
+                        string title_text = m2.Groups[1].Value;
                         string outresult = "";
                         if (title_text.Length > 60) outresult = "Title should be 50-60 char, this is: " + title_text.Length.ToString();
                         if (title_text.Length < 50) outresult = "Title should be 50-60 char, this is: " + title_text.Length.ToString();
@@ -774,7 +773,7 @@ namespace wEditor
         private void SeoSolve()
         {
             string images = @"<img.+?src=[\""'](.+?)[\""'].*?>";
-            string links = @"<a(.*)>(.*)</a>";
+            string links = @"<a(.*?)>(.*?)</a>";
             MatchCollection _links = Regex.Matches(editor.Text, links, RegexOptions.IgnoreCase | RegexOptions.Multiline);
             // Every replacement changes the text length, so later match positions, which were
             // taken from the text before the edits, are shifted by the running total. Example:
@@ -965,8 +964,7 @@ namespace wEditor
         /// </summary>
         private void eReSync(bool html_editor)
         {
-            // editor is dereferenced here before the null check on the next level.
-            if (editor.TsFile.Filemode == TsFile.eFileMode.DATABASE)
+            if (editor != null && editor.TsFile.Filemode == TsFile.eFileMode.DATABASE)
             {
 
                 if (editor != null)
@@ -1008,7 +1006,8 @@ namespace wEditor
             {
                 using (StreamReader reader = process.StandardOutput)
                 {
-                    string errors = process.StandardError.ReadToEnd();
+                    // Standard error is drained alongside, so neither full pipe can block the child.
+                    var errors = process.StandardError.ReadToEndAsync();
                     string result = reader.ReadToEnd();
                     return result;
                 }
