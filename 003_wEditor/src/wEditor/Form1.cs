@@ -361,7 +361,7 @@ namespace wEditor
             {
                 StartPosition = FormStartPosition.WindowsDefaultLocation;
                 // Fallback path: the position is left to Windows but the saved size is still
-                // applied; when nothing was saved this is the size of an empty rectangle.
+                // applied; when nothing was saved this is the default size.
                 Size = Settings.Default.WindowPosition.Size;
             }
             FileToolStrip.ItemAdded += new ToolStripItemEventHandler(FileToolStrip_ItemAdded);          
