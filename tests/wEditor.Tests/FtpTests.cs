@@ -362,7 +362,7 @@ namespace wEditor.Tests
             Form1 form = Connect();
             ClickEntry(form, "listServer", "ListServer_MouseDown1", "site", MouseButtons.Left, 2);
             ClickEntry(form, "listServer", "ListServer_MouseDown1", "page.html", MouseButtons.Left, 2);
-            string preview = null, uploaded = null;
+            string preview = null, uploaded = null, failed = null;
             Ui.OnDialog(d =>
             {
                 ListBox list = Get<ListBox>(d, "serverListView1");
@@ -374,16 +374,25 @@ namespace wEditor.Tests
                 preview = Get<Label>(d, "ImSize").Text;
                 Ui.OnDialog(open => Ui.ChooseFile(open, local, "Open"));
                 Get<Button>(d, "button1").PerformClick();
-                Get<Button>(d, "butUpl").PerformClick();
-                for (int i = 0; i < 500 && Get<BackgroundWorker>(d, "backgroundWorker1").IsBusy; i++) Ui.Pump();
-                Ui.Pump();
+                Action upload = () =>
+                {
+                    Get<Button>(d, "butUpl").PerformClick();
+                    Get<Button>(d, "butUpl").PerformClick();
+                    for (int i = 0; i < 500 && Get<BackgroundWorker>(d, "backgroundWorker1").IsBusy; i++) Ui.Pump();
+                    Ui.Pump();
+                };
+                upload();
                 uploaded = Get<Control>(d, "textBox21").Text;
+                File.Delete(local);
+                upload();
+                failed = Get<Control>(d, "textBox21").Text;
                 Get<Control>(d, "textBox22").Text = "a photo";
                 Ui.Press(d, "Insert");
             });
             Ui.Click(form, "textImage");
             Assert.StartsWith("3 x 2px", preview);
             Assert.True(File.Exists(Path.Combine(ftp.Root, "site", uploaded)));
+            Assert.Equal(uploaded, failed);
             Assert.Contains("src=\"" + uploaded + "\" alt=\"a photo\"", Ui.Current(form).Editor.Text);
             foreach (TsFile open in Ui.Tabs(form)) open.Saved = true;
             form.Close();

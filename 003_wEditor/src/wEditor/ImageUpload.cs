@@ -344,7 +344,9 @@ namespace wEditor
 		{
 			string extension = Path.GetExtension(FiltToUp);
 			string text = NewShort + extension;
-			// RunWorkerAsync throws if the worker is still busy.
+			// RunWorkerAsync throws if the worker is still busy, so the button stays off until
+			// RunWorkerCompleted.
+			butUpl.Enabled = false;
 			backgroundWorker1.RunWorkerAsync(text);
 			// RunWorkerCompleted runs later on the UI thread, so FiltInop is already set when it
 			// reads it.
@@ -371,6 +373,11 @@ namespace wEditor
 		private void backgroundWorker1_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
 		{
 			toolStripProgressBar1.Value = 0;
+			butUpl.Enabled = true;
+			// A failed upload shows its error and leaves the box alone, so no name of a file that
+			// is not on the server can be inserted.
+			toolStripStatusLabel1.Text = e.Error != null ? e.Error.Message : string.Empty;
+			if (e.Error != null) return;
 			// The folder is reloaded so the new file appears, and its name is put in the box that
 			// Insert returns.
 			FtpNAV();
