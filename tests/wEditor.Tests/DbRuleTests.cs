@@ -48,8 +48,9 @@ namespace wEditor.Tests
         }
 
         /// <summary>
-        /// Edits the value of row 0 at column edit to "z", then presses ADD ROW; keyColumn is the
-        /// primary key's position (-1: none), whose cell never goes into edit mode.
+        /// Edits the value of row 0 at column edit to "z", then presses ADD ROW (and, with no key,
+        /// REMOVE ROW, which leaves the table alone); keyColumn is the primary key's position
+        /// (-1: none), whose cell never goes into edit mode.
         /// </summary>
         [Theory]
         [InlineData("id int AUTO_INCREMENT PRIMARY KEY, v varchar(9)", "1, 'a'", 1, 0, "UPDATE `k` SET `v`='z' WHERE  `id`='1'", "1 z|2 ", "1 z|2 ")]
@@ -72,6 +73,7 @@ namespace wEditor.Tests
             Assert.Equal(update, Ui.Get<TextBoxBase>(helper, "richTExcept").Text);
             Ui.Get<Button>(helper, "buttonAddROW").PerformClick();
             Assert.Equal(grid, Db.Grid(helper));
+            if (keyColumn < 0) Ui.Get<Button>(helper, "cellRemover").PerformClick();
             Assert.Equal(table, string.Join("|", Db.Rows("SELECT * FROM k")));
             form.Close();
         }

@@ -244,12 +244,13 @@ namespace wEditor.Tests
                 .Select(r => string.Join(" ", r.Cells.Cast<DataGridViewCell>().Select(c => Convert.ToString(c.Value)))));
         }
 
+        /// <summary> Clicks, then double-clicks a grid cell, as the mouse does. </summary>
         public static void DoubleClick(dbHelper helper, int row, int column)
         {
             DataGridView grid = Ui.Get<DataGridView>(helper, "dataGridView1");
             grid.CurrentCell = grid.Rows[row].Cells[column];
-            typeof(dbHelper).GetMethod("dataGridView1_CellDoubleClick", BindingFlags.NonPublic | BindingFlags.Instance)
-                .Invoke(helper, new object[] { grid, new DataGridViewCellEventArgs(column, row) });
+            foreach (string handler in new[] { "dataGridView1_CellClick", "dataGridView1_CellDoubleClick" })
+                typeof(dbHelper).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(helper, new object[] { grid, new DataGridViewCellEventArgs(column, row) });
             Ui.Pump();
         }
 

@@ -1097,6 +1097,8 @@ namespace wEditor.Extended
                 var RI = dataGridView1.CurrentCell.RowIndex;
            
                 var key = GetKEY();
+                // With no key column no row can be named, so nothing is deleted.
+                if (key.NAME == null) return;
                 var kN =key.NAME.ToString();
                 var kV = dataGridView1.Rows[RI ].Cells[Convert.ToInt32(key.INDEX)].Value ;
 
