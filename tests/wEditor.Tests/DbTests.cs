@@ -50,7 +50,13 @@ namespace wEditor.Tests
             Assert.Contains("people", Ui.Get<ListBox>(helper, "dbListTables1").Items.Cast<object>().Select(i => i.ToString()));
             Assert.Equal("id name notes", string.Join(" ", Ui.Get<ListBox>(helper, "dbListTables2").Items.Cast<object>()));
             Assert.Equal("1 Ann first|2 Bob ", Db.Grid(helper));
-            Assert.Equal("2", Ui.Get<TextBox>(helper, "numeroRecord").Text);
+            TextBox record = Ui.Get<TextBox>(helper, "numeroRecord");
+            Assert.Equal("2", record.Text);
+            record.SelectionStart = 0;
+            KeyPressEventArgs minus = new KeyPressEventArgs('-'), m = new KeyPressEventArgs('m');
+            foreach (KeyPressEventArgs press in new[] { minus, m }) typeof(NumericTextBox).GetMethod("OnKeyPress", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(record, new object[] { press });
+            Assert.False(minus.Handled);
+            Assert.True(m.Handled);
             form.Close();
         }
 

@@ -31,9 +31,7 @@ namespace wEditor.Extended
             if (!(
                 (char.IsDigit(e.KeyChar))
                 ||
-                (e.KeyChar == (char)Keys.Subtract && SelectionStart == 0) 
-                ||
-                (e.KeyChar == (char)Keys.Delete) 
+                (e.KeyChar == '-' && SelectionStart == 0) 
                 ||
                 (e.KeyChar == (char)Keys.Back) 
                 ||
