@@ -111,9 +111,10 @@ namespace System.Windows.Forms
 			set
 			{
 				// Keeps the current numbers and only swaps the unit, so width 100 with value "%"
-				// becomes "100%" without conversion.
-				_element.Style += string.Format(";width:{0}{2};height:{1}{2}", this.Size.Width.ToString(System.Globalization.NumberFormatInfo.InvariantInfo),
-					this.Size.Height.ToString(System.Globalization.NumberFormatInfo.InvariantInfo), value);
+				// becomes "100%" without conversion; auto, which Size reads as 0, stays auto.
+				SizeF size = this.Size;
+				_element.Style += string.Format(";width:{0};height:{1}", size.Width == 0f ? "auto" : size.Width.ToString(System.Globalization.NumberFormatInfo.InvariantInfo) + value,
+					size.Height == 0f ? "auto" : size.Height.ToString(System.Globalization.NumberFormatInfo.InvariantInfo) + value);
 
 				OnElementPropertyChanged();
 			}
@@ -160,9 +161,9 @@ namespace System.Windows.Forms
 		{
 			HtmlElement tmp = _element.Document.CreateElement("div");
 			tmp.InnerHtml = newHtml;
-			// A single top-level node replaces the element by itself; several nodes, or none, keep
-			// the wrapping div.
-			HtmlElement newElement = tmp.Children.Count == 1 ? tmp.Children[0] : tmp;
+			// A single top-level node that is an element replaces the element by itself; several
+			// nodes (text counts, as Children holds only elements), or none, keep the wrapping div.
+			HtmlElement newElement = tmp.Children.Count == 1 && ((dynamic)tmp.DomElement).childNodes.length == 1 ? tmp.Children[0] : tmp;
 			_editor.WebBrowser.ReplaceElement(_element, newElement);
 			// Later calls act on the new element, since the old one has left the document.
 			_element = newElement;
