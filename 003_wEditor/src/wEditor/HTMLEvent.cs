@@ -29,10 +29,11 @@ namespace wEditor {
         }
         
         public HTMLEvent(Event evename, string evevalue, IHTMLElement element) {
+            // Set first, so the value below is written to the element.
+            _element = element;
             this.eventname = evename;
             this.eventValue = evevalue;
             this.Name = evename.ToString();
-            _element = element;
         }
         
         [DisplayNameAttribute("Event")]
@@ -52,16 +53,12 @@ namespace wEditor {
                 }
             }
             set {
-                try {
-                    // A failed write is swallowed, leaving both the element and the remembered
-                    // value unchanged.
-                    _element.setAttribute(eventname.ToString(), value, 1);
-                    // Recorded only after the element accepted it, so the getter's fallback
-                    // returns the last value actually stored.
-                    _eventvalue = value;
-                }
-                catch (System.Exception) {
-                }
+                // A failed write throws to the caller, leaving both the element and the
+                // remembered value unchanged.
+                _element.setAttribute(eventname.ToString(), value, 1);
+                // Recorded only after the element accepted it, so the getter's fallback
+                // returns the last value actually stored.
+                _eventvalue = value;
             }
         }
     }
