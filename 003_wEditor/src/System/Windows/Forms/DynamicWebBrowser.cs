@@ -91,7 +91,7 @@ namespace System.Windows.Forms
 
         /// <summary> Gets or sets the address (URL/location) to show in the web browser control. </summary>
         [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
-        public Uri Url { get; set; }
+        public Uri Url { get { return base.Url; } set { base.Url = value; } }
 
         /// <summary> Gets a value indicating whether the control has been initialized. </summary>
         public bool IsInitialized { get; private set; }

@@ -1,6 +1,5 @@
 using System.Drawing;
 using System.IO;
-using System.Web;
 
 namespace System.Windows.Forms
 {
@@ -26,7 +25,7 @@ namespace System.Windows.Forms
                 {
                     url = url.Substring(7);
                     if (url.StartsWith("/")) url = url.Substring(1);
-                    return HttpUtility.UrlDecode(url); // Need to unescape white spaces (%20), etc..
+                    return Uri.UnescapeDataString(url); // Need to unescape white spaces (%20), etc..
                 }
                 else return url;
             }
