@@ -94,7 +94,7 @@ namespace wEditor.Extended
         /// <summary>
         /// Set when a left-button drag starts in this list. While set, selection-change events are
         /// held back and text dropped onto the list is not added, so dragging an item onto itself
-        /// does not duplicate it. It is cleared only when the mouse leaves.
+        /// does not duplicate it. It is cleared when the press ends, and when the mouse leaves.
         /// </summary>
         private bool MOUSEISDOWNBYME = false;
 
@@ -113,9 +113,6 @@ namespace wEditor.Extended
         public void AddItem(string items)
         {
 
-
-            Bitmap a = new Bitmap(Properties.Resources.clone);
-
             foreach (var w in base.Items)
             {
                 if (((wEditor.Extended.StringMan.ItPan)(w)).ToStri.ToLower() == items.ToLower()) return;
@@ -128,6 +125,7 @@ namespace wEditor.Extended
                 {
                     visual = items.Substring(0, 29);
                 }
+            Bitmap a = new Bitmap(Properties.Resources.clone);
             base.Items.Add(new ItPan(a, visual, items));
         }
 
@@ -147,7 +145,7 @@ namespace wEditor.Extended
                 if (txt.Length > 80)
                     txt = txt.Substring(0, 45) + " ...";
                 // The text starts 28 pixels in, to the right of the icon drawn at x+4.
-                e.Graphics.DrawString(newOne.Display, this.Font, SystemBrushes.ControlText, new Point(e.Bounds.X + 26 + 2, e.Bounds.Y + 2));
+                e.Graphics.DrawString(txt, this.Font, SystemBrushes.ControlText, new Point(e.Bounds.X + 26 + 2, e.Bounds.Y + 2));
 
                 e.Graphics.DrawImage(newOne.Image, new Point(e.Bounds.X + 2 + 2, e.Bounds.Y + 2));
                 StringFormat sf = new StringFormat
@@ -165,6 +163,8 @@ namespace wEditor.Extended
                         e.Bounds.Height);
 
                 e.Graphics.DrawString(newOne.lang.ToString(), drawFont2, SystemBrushes.ActiveBorder, rectangle2, sf);
+                drawFont2.Dispose();
+                sf.Dispose();
 
 
 
@@ -249,7 +249,7 @@ namespace wEditor.Extended
                     {
                      builder.ToString()
                     };
-                    DataObject data2 = new DataObject(DataFormats.FileDrop, array);
+                    DataObject data2 = new DataObject(DataFormats.UnicodeText, array[0]);
                     data2.SetData(DataFormats.StringFormat, array[0]);
 
                     // Blocks until the drop completes or is cancelled.
@@ -262,6 +262,10 @@ namespace wEditor.Extended
                 catch (Exception)
                 {
 
+                }
+                finally
+                {
+                    MOUSEISDOWNBYME = false;
                 }
             }
 
