@@ -58,6 +58,8 @@ namespace wEditor
 										{
 											textBox21.Text = ftplistItem.nome;
 											Image image = ImgSTRM(ftplistItem.rootnome);
+											// The replaced preview is released before the new one takes its place.
+											if (pictureBox1x.Image != null) pictureBox1x.Image.Dispose();
 											pictureBox1x.Image = image;
 											ImSize.Text = image.Width.ToString() + " x " + image.Height.ToString() + "px " + GetFileSize(ftplistItem.dimensioni);
 											// The preview box is 445 px wide. Narrower images are
@@ -312,7 +314,8 @@ namespace wEditor
 				FiltToUp = openFileDialog.FileName;
 				Image image = Image.FromFile(FiltToUp);
 				// The preview gets a clone so the loaded image can be disposed at the end of this
-				// handler.
+				// handler. The replaced preview is released first.
+				if (pictureBox1x.Image != null) pictureBox1x.Image.Dispose();
 				pictureBox1x.Image = (Image)image.Clone();
 				bool flag2 = image.Size.Width < 445;
 				if (flag2)

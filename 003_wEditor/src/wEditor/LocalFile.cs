@@ -111,13 +111,13 @@ namespace wEditor
 		/// <param name="e"></param>
 		public void drawItem(DrawItemEventArgs e)
 		{
+			// A ".." row whose parent does not exist is left undrawn, not even its background.
+			if (DISPLAY == "..") if (!Directory.Exists(PARENT)) return;
 			System.Windows.Forms.Padding offset = new System.Windows.Forms.Padding(2, 2, 2, 4);
 			var defaultFont = SystemFonts.DefaultFont;
 			var smallFont = new Font(defaultFont.FontFamily, 6, FontStyle.Regular);
 			var addSizeFile = SIZE > 0;
 			var outputFormat = new StringFormat(StringFormat.GenericDefault);
-			// A ".." row whose parent does not exist is left undrawn, not even its background.
-			if (DISPLAY == "..") if (!Directory.Exists(PARENT)) return;
 			if ((e.State & DrawItemState.Selected) == DrawItemState.Selected)
 			{
 				e.Graphics.FillRectangle(Brushes.CornflowerBlue, e.Bounds);
@@ -150,6 +150,11 @@ namespace wEditor
 			var outputFormatDim = new StringFormat() { Alignment = StringAlignment.Far };
 			// The size is right-aligned inside the name box, on the same line as the name.
 			if (addSizeFile) e.Graphics.DrawString(GetFileSize(SIZE), smallFont, Brushes.Black, DisplayRect, outputFormatDim);
+			// SystemFonts hands out a new font on each call, so it is released like the others.
+			defaultFont.Dispose();
+			smallFont.Dispose();
+			outputFormat.Dispose();
+			outputFormatDim.Dispose();
 
 			e.DrawFocusRectangle();
 		}

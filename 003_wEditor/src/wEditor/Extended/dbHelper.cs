@@ -1170,6 +1170,7 @@ namespace wEditor.Extended
             SqlAdd sqladd = new SqlAdd();
 
             sqladd.ShowDialog();
+            sqladd.Dispose();
 
 
         }
