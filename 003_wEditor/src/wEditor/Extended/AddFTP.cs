@@ -78,8 +78,8 @@ namespace wEditor.Extended
 
         private void OkAddFtp_Click(object sender, EventArgs e)
         {
-            // server is only set by a check, and this button is enabled only after a passing one,
-            // so it is not null here.
+            // server is set by a check or by picking a stored server, and this button is enabled
+            // only after a passing check, so it is not null here.
             server.Save();
             DialogResult = DialogResult.OK;
             Close();
@@ -108,6 +108,8 @@ namespace wEditor.Extended
                 // The servers list and the list view are filled in the same order and removed from
                 // at the same index, so an item's position also indexes its server.
                 SelectedServer = servers[listView1.SelectedIndices[0]];
+                // The fields now show this server, so it is also the one that Save writes.
+                server = SelectedServer;
                 host.Text = SelectedServer.Host;
                 password.Text = SelectedServer.Pass;
                 port.Text = SelectedServer.Port.ToString();
