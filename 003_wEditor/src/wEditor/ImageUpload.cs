@@ -58,6 +58,8 @@ namespace wEditor
 										{
 											textBox21.Text = ftplistItem.nome;
 											Image image = ImgSTRM(ftplistItem.rootnome);
+											// The replaced preview is released before the new one takes its place.
+											if (pictureBox1x.Image != null) pictureBox1x.Image.Dispose();
 											pictureBox1x.Image = image;
 											ImSize.Text = image.Width.ToString() + " x " + image.Height.ToString() + "px " + GetFileSize(ftplistItem.dimensioni);
 											// The preview box is 445 px wide. Narrower images are
@@ -312,7 +314,8 @@ namespace wEditor
 				FiltToUp = openFileDialog.FileName;
 				Image image = Image.FromFile(FiltToUp);
 				// The preview gets a clone so the loaded image can be disposed at the end of this
-				// handler.
+				// handler. The replaced preview is released first.
+				if (pictureBox1x.Image != null) pictureBox1x.Image.Dispose();
 				pictureBox1x.Image = (Image)image.Clone();
 				bool flag2 = image.Size.Width < 445;
 				if (flag2)
@@ -344,7 +347,9 @@ namespace wEditor
 		{
 			string extension = Path.GetExtension(FiltToUp);
 			string text = NewShort + extension;
-			// RunWorkerAsync throws if the worker is still busy.
+			// RunWorkerAsync throws if the worker is still busy, so the button stays off until
+			// RunWorkerCompleted.
+			butUpl.Enabled = false;
 			backgroundWorker1.RunWorkerAsync(text);
 			// RunWorkerCompleted runs later on the UI thread, so FiltInop is already set when it
 			// reads it.
@@ -371,6 +376,11 @@ namespace wEditor
 		private void backgroundWorker1_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
 		{
 			toolStripProgressBar1.Value = 0;
+			butUpl.Enabled = true;
+			// A failed upload shows its error and leaves the box alone, so no name of a file that
+			// is not on the server can be inserted.
+			toolStripStatusLabel1.Text = e.Error != null ? e.Error.Message : string.Empty;
+			if (e.Error != null) return;
 			// The folder is reloaded so the new file appears, and its name is put in the box that
 			// Insert returns.
 			FtpNAV();
