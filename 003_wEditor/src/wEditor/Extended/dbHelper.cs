@@ -57,7 +57,7 @@ namespace wEditor.Extended
 
         protected override void OnDeactivate(EventArgs e)
         {
-            // The inactive window is dimmed. ShowSet tests for this exact value.
+            // The inactive window is dimmed.
             Opacity = 0.36;
             base.OnDeactivate(e);
         }
@@ -91,11 +91,11 @@ namespace wEditor.Extended
             }
 
             //showed hided
-            if (Opacity==0.36 && Visible)
+            if (Visible)
             {
                 
-                    // Reached when the window is visible and dimmed to 0.36 by OnDeactivate. That
-                    // literal and this check must change together.
+                    // Reached when the window is visible, dimmed by OnDeactivate or not; Show would
+                    // throw on a visible window.
                     Opacity = 0.96;
                 	return;
                 
