@@ -194,10 +194,11 @@ namespace wEditor.Tests
         public void SeoAnalyzerReportsAndCorrects()
         {
             Form1 form;
-            Scintilla editor = Open(out form, "seo.html", "<h1 id=\"a\">T</h1>\n<p id=\"a\">x</p>\n<a href=\"/y\" title=\"Y\">Y</a> <a href=\"/x\">Home</a>\n<img src=\"my_red-car.jpg\">\n<title>A page title that is some fifty-two characters long.</title>");
+            Scintilla editor = Open(out form, "seo.html", "<h1 id=\"a\">T</h1><h1>U</h1>\n<p id=\"a\">x</p><p id=\"b\">x</p>\n<a href=\"/y\" title=\"Y\">Y</a> <a href=\"/x\">Home</a>\n<img src=\"my_red-car.jpg\">\n<title>A page title that is some fifty-two characters long.</title>");
             Ui.Click(form, "SeoAnalys");
             string[] report = Ui.Get<ListBox>(form, "listBox1").Items.Cast<object>().Select(i => i.ToString()).ToArray();
             Assert.Contains("ID a IS DUPLICATED", report);
+            Assert.Contains("You should use only one  H1 Tag, current: 2", report);
             Assert.Contains("A - missing attribute TITLE", report);
             Assert.Contains("IMG - missing attribute ALT", report);
             Assert.Equal("IMG - Missing attribute ALT", editor.Lines[3].AnnotationText);

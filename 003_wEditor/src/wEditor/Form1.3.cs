@@ -498,11 +498,11 @@ namespace wEditor
                     string txt = editor.Text;
                     string images = @"<img(.*?)\/?>";
                     string title = @"<title>(.*)</title>";
-                    string h1 = @"<h1(.*)>(.*)</h1>";
-                    string h2 = @"<h2(.*)>(.*)</h2>";
+                    string h1 = @"<h1(.*?)>(.*?)</h1>";
+                    string h2 = @"<h2(.*?)>(.*?)</h2>";
                     string links = @"<a(.*?)>(.*?)</a>";
                     string meta = @"<meta[\s]+[^>]*?name[\s]?=[\s\""\']+(.*?)[\s\""\']+content[\s]?=[\s\""\']+(.*?)[\""\']+.*?>";
-                    string IDS = @"<(.*) id=[\s\""\']+(.*?)[\s\""\']";
+                    string IDS = @"<(.*?) id=[\s\""\']+(.*?)[\s\""\']";
                     TextBlock _block = new TextBlock(0, 0);
                     mshtml.IHTMLDocument2 doc2 = (mshtml.IHTMLDocument2)(new mshtml.HTMLDocument());
                     List<SeoBlock> resultes = new List<SeoBlock>();
