@@ -57,7 +57,7 @@ namespace wEditor.Extended
 
         protected override void OnDeactivate(EventArgs e)
         {
-            // The inactive window is dimmed.
+            // The inactive window is dimmed. ShowSet tests for this exact value.
             Opacity = 0.36;
             base.OnDeactivate(e);
         }
@@ -91,21 +91,22 @@ namespace wEditor.Extended
             }
 
             //showed hided
-            if (Visible)
+            if (Opacity==0.36 && Visible)
             {
                 
-                    // Reached when the window is visible, dimmed by OnDeactivate or not; Show would
-                    // throw on a visible window.
+                    // Reached when the window is visible and dimmed to 0.36 by OnDeactivate. That
+                    // literal and this check must change together.
                     Opacity = 0.96;
                 	return;
                 
             }
             
  
-            // A minimized window is restored maximized, not to its previous size.
+            // A minimized window is restored maximized, not to its previous size; one already
+            // shown is left as it is, since Show would throw on it.
             if (WindowState == FormWindowState.Minimized)
                 WindowState = FormWindowState.Maximized;
-            else
+            else if (!Visible)
                 Show(owner);
         }
 
