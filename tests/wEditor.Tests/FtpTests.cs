@@ -83,6 +83,12 @@ namespace wEditor.Tests
             }
         }
 
+        /// <summary> Stops or continues the FTP server, so that an upload waits meanwhile. </summary>
+        public void Pause(bool stop)
+        {
+            Process.Start("kill", (stop ? "-STOP " : "-CONT ") + servers[0].Id).WaitForExit();
+        }
+
         public void Dispose()
         {
             foreach (Process server in servers)
@@ -374,17 +380,24 @@ namespace wEditor.Tests
                 preview = Get<Label>(d, "ImSize").Text;
                 Ui.OnDialog(open => Ui.ChooseFile(open, local, "Open"));
                 Get<Button>(d, "button1").PerformClick();
-                Action upload = () =>
+                Action<bool> upload = browse =>
                 {
+                    ftp.Pause(true);
                     Get<Button>(d, "butUpl").PerformClick();
+                    if (browse)
+                    {
+                        Ui.OnDialog(open => Ui.ChooseFile(open, local, "Open"));
+                        Get<Button>(d, "button1").PerformClick();
+                    }
                     Get<Button>(d, "butUpl").PerformClick();
+                    ftp.Pause(false);
                     for (int i = 0; i < 500 && Get<BackgroundWorker>(d, "backgroundWorker1").IsBusy; i++) Ui.Pump();
                     Ui.Pump();
                 };
-                upload();
+                upload(true);
                 uploaded = Get<Control>(d, "textBox21").Text;
                 File.Delete(local);
-                upload();
+                upload(false);
                 failed = Get<Control>(d, "textBox21").Text;
                 Get<Control>(d, "textBox22").Text = "a photo";
                 Ui.Press(d, "Insert");

@@ -328,7 +328,8 @@ namespace wEditor
 				}
 				long length = new FileInfo(FiltToUp).Length;
 				ImSize.Text = image.Width.ToString() + " x " + image.Height.ToString() + "px " + GetFileSize(length);
-				butUpl.Enabled = true;
+				// Upload stays off while an upload still runs; RunWorkerCompleted turns it back on.
+				butUpl.Enabled = !backgroundWorker1.IsBusy;
 				image.Dispose();
 			}
 		}
