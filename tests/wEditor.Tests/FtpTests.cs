@@ -383,14 +383,21 @@ namespace wEditor.Tests
                 Action<bool> upload = browse =>
                 {
                     ftp.Pause(true);
-                    Get<Button>(d, "butUpl").PerformClick();
-                    if (browse)
+                    try
                     {
-                        Ui.OnDialog(open => Ui.ChooseFile(open, local, "Open"));
-                        Get<Button>(d, "button1").PerformClick();
+                        Get<Button>(d, "butUpl").PerformClick();
+                        if (browse)
+                        {
+                            Ui.OnDialog(open => Ui.ChooseFile(open, local, "Open"));
+                            Get<Button>(d, "button1").PerformClick();
+                        }
+                        Get<Button>(d, "butUpl").PerformClick();
                     }
-                    Get<Button>(d, "butUpl").PerformClick();
-                    ftp.Pause(false);
+                    finally
+                    {
+                        // The other FTP tests share the server.
+                        ftp.Pause(false);
+                    }
                     for (int i = 0; i < 500 && Get<BackgroundWorker>(d, "backgroundWorker1").IsBusy; i++) Ui.Pump();
                     Ui.Pump();
                 };
