@@ -9,8 +9,6 @@ Module Main
         Dim iRet As Integer
         Dim MyBufferSize As Integer = 4096
         Dim MyBuffer(MyBufferSize) As Byte
-        Dim MyOtherBufferSize As Integer = 4096
-        Dim MyOtherBuffer(MyOtherBufferSize) As Byte
         Dim iResult As Integer
         Dim SIO_RCVALL As Integer
 
@@ -21,7 +19,7 @@ Module Main
         sPL3IpSock.Blocking = False
         sHostEntry = Dns.GetHostByName(Dns.GetHostName())
         ' The first address from the host lookup decides which interface is captured.
-        sPL3IpSock.Bind(New IPEndPoint(IPAddress.Parse(sHostEntry.AddressList(0).ToString()), 0))
+        sPL3IpSock.Bind(New IPEndPoint(sHostEntry.AddressList(0), 0))
         sPL3IpSock.SetSocketOption(SocketOptionLevel.IP, SocketOptionName.HeaderIncluded, 1)
 
         'enable promiscuous mode - so we can see all packets on nic this interface is bound to
@@ -112,7 +110,7 @@ Module Main
         While (iBufferIndex < buflen)
             ' Hex gives one digit below 16, so pad to keep every byte two digits, e.g. 10 becomes
             ' "0A".
-            If Len(Hex(buf(iBufferIndex)).ToString) < 2 Then
+            If Len(Hex(buf(iBufferIndex))) < 2 Then
                 strNormalized &= "0"
             End If
             strNormalized &= Hex(buf(iBufferIndex)) & " "
