@@ -160,43 +160,43 @@ Module Main
         parser.Entries.Clear()
 
         ' Seconds entry
-        Dim entry1 As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Switch, "s")
-        entry1.Required = False
-        parser.Entries.Add(entry1)
-        Dim value1 As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Value)
-        value1.MustFollowEntry = entry1
-        value1.MustFollow = CommandLineParse.CommandTypeEnum.Switch
-        value1.Required = False
-        parser.Entries.Add(value1)
+        Dim secondsEntry As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Switch, "s")
+        secondsEntry.Required = False
+        parser.Entries.Add(secondsEntry)
+        Dim secondsValue As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Value)
+        secondsValue.MustFollowEntry = secondsEntry
+        secondsValue.MustFollow = CommandLineParse.CommandTypeEnum.Switch
+        secondsValue.Required = False
+        parser.Entries.Add(secondsValue)
 
         ' Packets entry
-        Dim entry2 As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Switch, "p")
-        entry2.Required = False
-        parser.Entries.Add(entry2)
-        Dim value2 As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Value)
-        value2.MustFollowEntry = entry2
-        value2.MustFollow = CommandLineParse.CommandTypeEnum.Switch
-        value2.Required = False
-        parser.Entries.Add(value2)
+        Dim packetsEntry As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Switch, "p")
+        packetsEntry.Required = False
+        parser.Entries.Add(packetsEntry)
+        Dim packetsValue As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Value)
+        packetsValue.MustFollowEntry = packetsEntry
+        packetsValue.MustFollow = CommandLineParse.CommandTypeEnum.Switch
+        packetsValue.Required = False
+        parser.Entries.Add(packetsValue)
 
         ' Outfile entry
-        Dim entry3 As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Switch, "f")
-        entry3.Required = False
-        parser.Entries.Add(entry3)
-        Dim value3 As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.String)
-        value3.MustFollowEntry = entry3
-        value3.Required = False
-        parser.Entries.Add(value3)
+        Dim outfileEntry As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Switch, "f")
+        outfileEntry.Required = False
+        parser.Entries.Add(outfileEntry)
+        Dim outfileValue As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.String)
+        outfileValue.MustFollowEntry = outfileEntry
+        outfileValue.Required = False
+        parser.Entries.Add(outfileValue)
 
         ' Including a help switch
-        Dim entry4 As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Switch, "h")
-        entry4.Required = False
-        parser.Entries.Add(entry4)
+        Dim helpEntry As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Switch, "h")
+        helpEntry.Required = False
+        parser.Entries.Add(helpEntry)
 
         ' Including a completely different method of calling the help
-        Dim qentry4 As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Switch, "?")
-        qentry4.Required = False
-        parser.Entries.Add(qentry4)
+        Dim questionEntry As CommandLineEntry = parser.CreateEntry(CommandTypeEnum.Switch, "?")
+        questionEntry.Required = False
+        parser.Entries.Add(questionEntry)
 
     End Sub
 
