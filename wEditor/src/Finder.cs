@@ -108,14 +108,14 @@ public class Finder
          string docText = editor.Text;
          // Length of the current match; a match spanning 10..15 gives 5.
          int distance = _lastfoundresult.EndIndex - _lastfoundresult.StartIndex;
-        int ok = 0;
+        int offset = 0;
          if (IsRegex == false)
          {
              docText = docText.Remove(_lastfoundresult.StartIndex, distance);
              docText = docText.Insert(_lastfoundresult.StartIndex, _trepla);
              // Change in document length. Replacing a 5-character match with 8 characters gives
              // +3, which is added to every stored result below.
-             ok = _trepla.Length - distance;
+             offset = _trepla.Length - distance;
 
          }
          else   
@@ -126,10 +126,10 @@ public class Finder
              replaceText = CompileRegEx(_tfind).Replace(replaceText, _trepla);
              docText = docText.Remove(_lastfoundresult.StartIndex, distance);
              docText = docText.Insert(_lastfoundresult.StartIndex, replaceText);
-             ok = replaceText.Length - distance;
+             offset = replaceText.Length - distance;
          }
          editor.Text = docText;
-           findResultCollection.UpdateIndices(ok);
+           findResultCollection.UpdateIndices(offset);
            FindMode = FindMode.START;
            // Removing the result also moves the cursor and picks the next current result.
            findResultCollection.RemoveResult(_lastfoundresult);
@@ -147,8 +147,8 @@ public class Finder
                 int distance = result.EndIndex - result.StartIndex;
               
 
-                int ok = _tfind.Length - distance;
-                findResultCollection.UpdateIndices(ok);
+                int offset = _tfind.Length - distance;
+                findResultCollection.UpdateIndices(offset);
                 findResultCollection.RemoveResult(result);
             }
             
