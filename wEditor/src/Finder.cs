@@ -174,8 +174,7 @@ public class Finder
      
        try
        {
-           System.Text.RegularExpressions.Regex rx =  new System.Text.RegularExpressions.Regex(input, IgnoreCase ? _regexoption : System.Text.RegularExpressions.RegexOptions.None);
-           return rx;
+           return new System.Text.RegularExpressions.Regex(input, IgnoreCase ? _regexoption : System.Text.RegularExpressions.RegexOptions.None);
        }
        catch (Exception )
        {  
