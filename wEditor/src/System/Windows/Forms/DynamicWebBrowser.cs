@@ -471,10 +471,8 @@ namespace System.Windows.Forms
             /// </summary>
             int IDocHostUIHandler.GetHostInfo(ref DOCHOSTUIINFO info)
             {
-                int dwDOCHOSTUIFLAG_CUSTOM = 0;
                 int hr = _baseIDocHostUIHandler.GetHostInfo(ref info);
                 info.dwFlags = info.dwFlags | (int)DOCHOSTUIFLAG.DIV_BLOCKDEFAULT;
-                dwDOCHOSTUIFLAG_CUSTOM |= (int)DOCHOSTUIFLAG.DIV_BLOCKDEFAULT;
 
                 return hr;
             }
