@@ -401,8 +401,8 @@ Public Class FrmMain
     Public Sub ImportModules()
 
         Dim StrModule() As String
-        Dim StrScript As String
-        Dim StrScriptFilename As String
+        Dim StrModuleFolderName As String
+        Dim StrModuleFolder As String
         Dim StrScriptPath As String
         Dim IntModulesLoop As Integer = 0
 
@@ -427,10 +427,10 @@ Public Class FrmMain
                     If StrModule(0) = Microsoft.VisualBasic.Left(LVModulesItem.Text, InStr(LVModulesItem.Text, "-") - 1) Then
 
                         StrScriptPath = StrModule(1)
-                        StrScriptFilename = Microsoft.VisualBasic.Mid(StrScriptPath, 1, InStrRev(StrScriptPath, "\") - 1)
-                        StrScript = Microsoft.VisualBasic.Mid(StrScriptFilename, InStrRev(StrScriptFilename, "\") + 1, Len(StrScriptPath))
+                        StrModuleFolder = Microsoft.VisualBasic.Mid(StrScriptPath, 1, InStrRev(StrScriptPath, "\") - 1)
+                        StrModuleFolderName = Microsoft.VisualBasic.Mid(StrModuleFolder, InStrRev(StrModuleFolder, "\") + 1, Len(StrScriptPath))
 
-                        If ValidateModuleRequiredFiles(StrScriptFilename) = False Then
+                        If ValidateModuleRequiredFiles(StrModuleFolder) = False Then
                             LVModules.Items(IntModulesLoop).BackColor = System.Drawing.Color.LightGray
                             LVModules.Items(IntModulesLoop).ForeColor = System.Drawing.Color.Red
                             LVModules.Items(IntModulesLoop).Text = LVModules.Items(IntModulesLoop).Text & " !!!MISSING REQUIRED FILES!!!"
