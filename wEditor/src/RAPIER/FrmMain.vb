@@ -554,7 +554,7 @@ Public Class FrmMain
 
                             Me.Refresh()
 
-                            IntModuleRetCode = RunRAIPERModule(StrModules(1))
+                            IntModuleRetCode = RunRAPIERModule(StrModules(1))
 
                             Me.Refresh()
                             'stop time

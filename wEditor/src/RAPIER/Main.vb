@@ -476,7 +476,7 @@ Public Module Main
     End Function
 
     'This run's folder for the module (StrLogDirectory\name) is the script's working folder and first argument
-    Public Function RunRAIPERModule(ByVal StrScriptPath As String) As Integer
+    Public Function RunRAPIERModule(ByVal StrScriptPath As String) As Integer
         Dim StrModule() As String
         Dim StrModuleName As String = Mid(StrScriptPath, Math.Max(InStrRev(StrScriptPath, "\"), InStrRev(StrScriptPath, "/")) + 1)
 
