@@ -69,7 +69,7 @@ Public Class RuleTests
                            {"# Pre", "/kept" & vbTab & "1" & vbTab & "2026-01-01 00:00:00", "/gone" & vbTab & "2" & vbTab & "2026-01-01 00:00:00", "/grown" & vbTab & "3" & vbTab & "2026-01-01 00:00:00"})
         File.WriteAllLines(Path.Combine(StrForensic, "Post.txt"),
                            {"# Post", "/kept" & vbTab & "1" & vbTab & "2026-01-01 00:00:00", "/grown" & vbTab & "4" & vbTab & "2026-01-01 00:00:05", "/new" & vbTab & "5" & vbTab & "2026-01-01 00:00:06"})
-        DTTotalExecutionTime = 7
+        LngTotalExecutionSeconds = 7
 
         DiffForensicSnapshots()
 

@@ -584,7 +584,7 @@ Public Class FrmMain
 
                             UpdateStatus("Running Forensic Integrity Post-Snapshot")
 
-                            DTTotalExecutionTime = TotalSecondsDiff
+                            LngTotalExecutionSeconds = TotalSecondsDiff
 
                             Call GenerateForensicSnapshot("Post")
 

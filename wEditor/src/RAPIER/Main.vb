@@ -45,7 +45,7 @@ Public Module Main
     Public BolUploadResults As Boolean = True
     Public BolForensicIntegrityCheck As Boolean = False
     Public BolCancelFlag As Boolean = False
-    Public DTTotalExecutionTime As Long = 0
+    Public LngTotalExecutionSeconds As Long = 0
     Public StrProcessPriority As String = "Normal"
     Public StrProcessOwner As String = ""
 
@@ -595,7 +595,7 @@ Public Module Main
 
         LstLines.Insert(0, "# RAPIER Forensic Integrity " & StrPrePost & "-Snapshot " & Format(Now, "yyyy-MM-dd HH:mm:ss"))
         If StrPrePost = "Post" Then
-            LstLines.Insert(1, "# Total Module Execution Time: " & CStr(DTTotalExecutionTime) & " seconds")
+            LstLines.Insert(1, "# Total Module Execution Time: " & CStr(LngTotalExecutionSeconds) & " seconds")
         End If
 
         Try
@@ -636,7 +636,7 @@ Public Module Main
         Dim StrPath As String
 
         LstReport.Add("RAPIER Forensic Integrity Report")
-        LstReport.Add("Total Module Execution Time: " & CStr(DTTotalExecutionTime) & " seconds")
+        LstReport.Add("Total Module Execution Time: " & CStr(LngTotalExecutionSeconds) & " seconds")
 
         For Each StrPath In DictPost.Keys
             If Not DictPre.ContainsKey(StrPath) Then
