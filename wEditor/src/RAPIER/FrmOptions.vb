@@ -63,14 +63,14 @@ Public Class FrmOptions
     End Sub
 
     Private Sub BtnSelectResultsDirectory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSelectResultsDirectory.Click
-        Dim FbdModuleDirectory As New System.Windows.Forms.FolderBrowserDialog
+        Dim FbdResultsDirectory As New System.Windows.Forms.FolderBrowserDialog
 
-        FbdModuleDirectory.SelectedPath = StrRAPIERDirectory
-        FbdModuleDirectory.Description = "Select Results Directory"
+        FbdResultsDirectory.SelectedPath = StrRAPIERDirectory
+        FbdResultsDirectory.Description = "Select Results Directory"
 
-        If FbdModuleDirectory.ShowDialog = Windows.Forms.DialogResult.OK Then
-            If FbdModuleDirectory.SelectedPath <> "" Then
-                TbResultsDirectory.Text = FbdModuleDirectory.SelectedPath
+        If FbdResultsDirectory.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If FbdResultsDirectory.SelectedPath <> "" Then
+                TbResultsDirectory.Text = FbdResultsDirectory.SelectedPath
             End If
         End If
     End Sub
