@@ -43,7 +43,6 @@ Public Class FrmMain
             FrmMainAccess.SelectAllScan()
         End If
 
-        '***!!! GUI MODULE SELECTION BY ARRAY
         If IsArray(ArrModulesIncludedList) Then
             For Each StrModule In ArrModulesIncludedList
                 FrmMainAccess.SelectIndividualModule(StrModule)
@@ -200,7 +199,6 @@ Public Class FrmMain
         If BolEnableGUI = True Then  'GUI ENABLED
             WriteLineToLogFile("RAPIER GUI Loaded Successfully")
 
-            '***!!! GUI REMOTE RUN BY XML
             If BolRemoteRun = True Then
                 Me.CbRemote.Enabled = False
                 BtnCancel.Enabled = False
@@ -804,7 +802,6 @@ Public Class FrmMain
         Next
     End Sub
 
-    '***!!! GUI MODULE SELECTION BY NAME
     Public Sub SelectIndividualModule(ByVal StrModuleName As String)
         Dim StrModules() As String
         Dim IntModulesLoop As Integer = 0
@@ -820,7 +817,6 @@ Public Class FrmMain
         Next
     End Sub
 
-    '***GUI disable
     Public Sub InterfaceChange(ByVal StrEnableDisable As String, ByVal BolRunningRAPIER As Boolean)
         Dim BolEnableInterface As Boolean
 
@@ -849,7 +845,6 @@ Public Class FrmMain
 
     End Sub
 
-    '***GUI disable
     'Needs to be called when changes are made to items on the menu so the items look like they have been unselected
     Public Sub RefreshForm()
         Me.Refresh()
@@ -997,7 +992,6 @@ Public Class FrmMain
         StrFilesFolders = DirectoryListing(StrDirectoryPath)
 
         For Each StrTFN In StrFilesFolders
-            '***GUI Extra rapier.pdb folder
             If InStr(LCase(StrTFN(0)), "\results") = 0 And InStr(LCase(StrTFN(0)), "\rapier.pdb") = 0 Then
                 StrFQTFN = StrTFN(0)
                 StrURLFTFN = Microsoft.VisualBasic.Mid(StrFQTFN, Len(StrRAPIERDirectory) + 1, Len(StrFQTFN))
