@@ -36,17 +36,17 @@ Module RAPIERServer
 
         Try
             If StrOp = "ping" Then
-                Answer(Context, 200, "pong")
+                Answer(Context, HttpStatusCode.OK, "pong")
             ElseIf StrPath = "/upload" Then
                 ServeUpload(Context)
             ElseIf StrPath = "/current" Or StrPath.StartsWith("/current/") Then
                 ServeRelease(Context, FindInRelease(Mid(StrPath, 9)), StrOp)
             Else
-                Answer(Context, 404, "not found")
+                Answer(Context, HttpStatusCode.NotFound, "not found")
             End If
         Catch ex As Exception
             Try
-                Answer(Context, 500, ex.Message)
+                Answer(Context, HttpStatusCode.InternalServerError, ex.Message)
             Catch
                 'The client has gone
             End Try
@@ -55,9 +55,9 @@ Module RAPIERServer
 
     Private Sub ServeRelease(ByVal Context As HttpListenerContext, ByVal StrLocal As String, ByVal StrOp As String)
         If StrLocal Is Nothing Then
-            Answer(Context, 404, "not found")
+            Answer(Context, HttpStatusCode.NotFound, "not found")
         ElseIf StrOp = "exists" Then
-            Answer(Context, 200, If(File.Exists(StrLocal), "file", "dir"))
+            Answer(Context, HttpStatusCode.OK, If(File.Exists(StrLocal), "file", "dir"))
         ElseIf Directory.Exists(StrLocal) Then
             Select Case StrOp
                 Case "", "list"
@@ -65,11 +65,11 @@ Module RAPIERServer
                     For Each StrEntry As String In Directory.GetFileSystemEntries(StrLocal).OrderBy(Function(S) S, StringComparer.Ordinal)
                         StrListing.Append(Path.GetFileName(StrEntry) & vbTab & If(File.Exists(StrEntry), "file", "dir") & vbLf)
                     Next
-                    Answer(Context, 200, StrListing.ToString())
+                    Answer(Context, HttpStatusCode.OK, StrListing.ToString())
                 Case "dirsha1"
-                    Answer(Context, 200, DirectorySHA1(StrLocal))
+                    Answer(Context, HttpStatusCode.OK, DirectorySHA1(StrLocal))
                 Case Else
-                    Answer(Context, 400, "not a file operation on a folder: " & StrOp)
+                    Answer(Context, HttpStatusCode.BadRequest, "not a file operation on a folder: " & StrOp)
             End Select
         Else
             Select Case StrOp
@@ -81,15 +81,15 @@ Module RAPIERServer
                     End Using
                     Context.Response.Close()
                 Case "sha1"
-                    Answer(Context, 200, FileHash(StrLocal, SHA1.Create()))
+                    Answer(Context, HttpStatusCode.OK, FileHash(StrLocal, SHA1.Create()))
                 Case "md5"
-                    Answer(Context, 200, FileHash(StrLocal, MD5.Create()))
+                    Answer(Context, HttpStatusCode.OK, FileHash(StrLocal, MD5.Create()))
                 Case "info"
-                    Answer(Context, 200, FileVersion(StrLocal) & vbTab &
+                    Answer(Context, HttpStatusCode.OK, FileVersion(StrLocal) & vbTab &
                            File.GetLastWriteTimeUtc(StrLocal).ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & vbTab &
                            CStr(New FileInfo(StrLocal).Length))
                 Case Else
-                    Answer(Context, 400, "not a folder operation on a file: " & StrOp)
+                    Answer(Context, HttpStatusCode.BadRequest, "not a folder operation on a file: " & StrOp)
             End Select
         End If
     End Sub
@@ -159,7 +159,7 @@ Module RAPIERServer
         Dim StrName As String = ""
 
         If Context.Request.HttpMethod <> "POST" Then
-            Answer(Context, 405, "POST a zip file")
+            Answer(Context, HttpStatusCode.MethodNotAllowed, "POST a zip file")
             Exit Sub
         End If
 
@@ -178,7 +178,7 @@ Module RAPIERServer
             Dim IntEnd As Integer = If(IntHeaders < 0 Or IntData < 4, -1, StrBody.IndexOf(vbCrLf & StrBoundary, IntData, StringComparison.Ordinal))
 
             If IntEnd < 0 Then
-                Answer(Context, 400, "no file in the form")
+                Answer(Context, HttpStatusCode.BadRequest, "no file in the form")
                 Exit Sub
             End If
 
@@ -189,12 +189,12 @@ Module RAPIERServer
 
         StrName = Path.GetFileName(StrName.Replace("\"c, "/"c).Replace("/"c, Path.DirectorySeparatorChar))
         If StrName = "" Or BytBody.Length < 4 OrElse Not (BytBody(0) = &H50 And BytBody(1) = &H4B) Then
-            Answer(Context, 400, "not a zip file")
+            Answer(Context, HttpStatusCode.BadRequest, "not a zip file")
             Exit Sub
         End If
 
         File.WriteAllBytes(Path.Combine(StrUploadsFolder, StrName), BytBody)
-        Answer(Context, 201, StrName)
+        Answer(Context, HttpStatusCode.Created, StrName)
     End Sub
 
     Private Sub Answer(ByVal Context As HttpListenerContext, ByVal IntStatus As Integer, ByVal StrText As String)

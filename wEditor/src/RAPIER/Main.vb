@@ -792,7 +792,7 @@ Public Module Main
         Dim IntStatus As Integer
         Dim StrAnswer As String = HTTPRequest(StrURL, "exists", IntStatus)
 
-        If IntStatus = 404 Then
+        If IntStatus = Net.HttpStatusCode.NotFound Then
             Return False
         ElseIf StrAnswer Is Nothing Then
             Return True
