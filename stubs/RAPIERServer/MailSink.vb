@@ -84,17 +84,17 @@ Friend Class MailSink
 
     'Reads the message up to the line holding a single "." and writes it to a new file; returns the file's name
     Private Function Store(ByVal Reader As StreamReader, ByVal StrFrom As String, ByVal LstTo As List(Of String)) As String
-        Dim StrMessage As New StringBuilder
+        Dim SBMessage As New StringBuilder
         Dim StrLine As String = Reader.ReadLine()
 
-        StrMessage.Append("X-Envelope-From: " & StrFrom & vbCrLf & "X-Envelope-To: " & String.Join(", ", LstTo) & vbCrLf)
+        SBMessage.Append("X-Envelope-From: " & StrFrom & vbCrLf & "X-Envelope-To: " & String.Join(", ", LstTo) & vbCrLf)
         Do Until StrLine Is Nothing OrElse StrLine = "."
-            StrMessage.Append(If(StrLine.StartsWith("."), StrLine.Substring(1), StrLine) & vbCrLf)
+            SBMessage.Append(If(StrLine.StartsWith("."), StrLine.Substring(1), StrLine) & vbCrLf)
             StrLine = Reader.ReadLine()
         Loop
 
         Dim StrName As String = Format(Now, "yyyyMMdd-HHmmss") & "-" & CStr(Interlocked.Increment(IntStored)) & ".eml"
-        File.WriteAllText(Path.Combine(MailFolder, StrName), StrMessage.ToString(), Encoding.GetEncoding(28591))
+        File.WriteAllText(Path.Combine(MailFolder, StrName), SBMessage.ToString(), Encoding.GetEncoding(28591))
 
         Return StrName
     End Function

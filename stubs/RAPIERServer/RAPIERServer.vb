@@ -61,11 +61,11 @@ Module RAPIERServer
         ElseIf Directory.Exists(StrLocal) Then
             Select Case StrOp
                 Case "", "list"
-                    Dim StrListing As New StringBuilder
+                    Dim SBListing As New StringBuilder
                     For Each StrEntry As String In Directory.GetFileSystemEntries(StrLocal).OrderBy(Function(S) S, StringComparer.Ordinal)
-                        StrListing.Append(Path.GetFileName(StrEntry) & vbTab & If(File.Exists(StrEntry), "file", "dir") & vbLf)
+                        SBListing.Append(Path.GetFileName(StrEntry) & vbTab & If(File.Exists(StrEntry), "file", "dir") & vbLf)
                     Next
-                    Answer(Context, HttpStatusCode.OK, StrListing.ToString())
+                    Answer(Context, HttpStatusCode.OK, SBListing.ToString())
                 Case "dirsha1"
                     Answer(Context, HttpStatusCode.OK, DirectorySHA1(StrLocal))
                 Case Else
