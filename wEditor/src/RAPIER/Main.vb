@@ -45,7 +45,7 @@ Public Module Main
     Public BolUploadResults As Boolean = True
     Public BolForensicIntegrityCheck As Boolean = False
     Public BolCancelFlag As Boolean = False
-    Public DTTotalExecutionTime As Long = 0
+    Public LngTotalExecutionSeconds As Long = 0
     Public StrProcessPriority As String = "Normal"
     Public StrProcessOwner As String = ""
 
@@ -476,7 +476,7 @@ Public Module Main
     End Function
 
     'This run's folder for the module (StrLogDirectory\name) is the script's working folder and first argument
-    Public Function RunRAIPERModule(ByVal StrScriptPath As String) As Integer
+    Public Function RunRAPIERModule(ByVal StrScriptPath As String) As Integer
         Dim StrModule() As String
         Dim StrModuleName As String = Mid(StrScriptPath, Math.Max(InStrRev(StrScriptPath, "\"), InStrRev(StrScriptPath, "/")) + 1)
 
@@ -595,7 +595,7 @@ Public Module Main
 
         LstLines.Insert(0, "# RAPIER Forensic Integrity " & StrPrePost & "-Snapshot " & Format(Now, "yyyy-MM-dd HH:mm:ss"))
         If StrPrePost = "Post" Then
-            LstLines.Insert(1, "# Total Module Execution Time: " & CStr(DTTotalExecutionTime) & " seconds")
+            LstLines.Insert(1, "# Total Module Execution Time: " & CStr(LngTotalExecutionSeconds) & " seconds")
         End If
 
         Try
@@ -636,7 +636,7 @@ Public Module Main
         Dim StrPath As String
 
         LstReport.Add("RAPIER Forensic Integrity Report")
-        LstReport.Add("Total Module Execution Time: " & CStr(DTTotalExecutionTime) & " seconds")
+        LstReport.Add("Total Module Execution Time: " & CStr(LngTotalExecutionSeconds) & " seconds")
 
         For Each StrPath In DictPost.Keys
             If Not DictPre.ContainsKey(StrPath) Then
@@ -792,7 +792,7 @@ Public Module Main
         Dim IntStatus As Integer
         Dim StrAnswer As String = HTTPRequest(StrURL, "exists", IntStatus)
 
-        If IntStatus = 404 Then
+        If IntStatus = Net.HttpStatusCode.NotFound Then
             Return False
         ElseIf StrAnswer Is Nothing Then
             Return True
