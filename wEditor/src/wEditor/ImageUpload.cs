@@ -33,28 +33,21 @@ namespace wEditor
 			// Clicks on empty space or on a different row are ignored.
 			if (e.Button == MouseButtons.Left && e.Clicks == 1)
 			{
-				bool flag = serverListView1.Items.Count > 0;
-				if (flag)
+				if (serverListView1.Items.Count > 0)
 				{
-					bool flag2 = serverListView1.SelectedIndex < 0;
-					if (!flag2)
+					if (serverListView1.SelectedIndex >= 0)
 					{
 						int num = serverListView1.IndexFromPoint(e.Location);
-						bool flag3 = num == -1;
-						if (!flag3)
+						if (num != -1)
 						{
-							bool flag4 = num == serverListView1.SelectedIndex;
-							if (flag4)
+							if (num == serverListView1.SelectedIndex)
 							{
-								bool flag5 = serverListView1.SelectedItem != null;
-								if (flag5)
+								if (serverListView1.SelectedItem != null)
 								{
-									bool flag6 = serverListView1.SelectedItem.ToString().Length != 0;
-									if (flag6)
+									if (serverListView1.SelectedItem.ToString().Length != 0)
 									{
 										FTPListItem ftplistItem = (FTPListItem)serverListView1.Items[serverListView1.SelectedIndex];
-										bool flag7 = ftplistItem.tipo == FTPListItem.TIPO.IMMAGINE;
-										if (flag7)
+										if (ftplistItem.tipo == FTPListItem.TIPO.IMMAGINE)
 										{
 											textBox21.Text = ftplistItem.nome;
 											Image image = ImgSTRM(ftplistItem.rootnome);
@@ -81,40 +74,30 @@ namespace wEditor
 					}
 				}
 			}
-			bool flag8 = e.Button == MouseButtons.Left && e.Clicks == 2;
-			if (flag8)
+			if (e.Button == MouseButtons.Left && e.Clicks == 2)
 			{
-				bool flag9 = serverListView1.Items.Count > 0;
-				if (flag9)
+				if (serverListView1.Items.Count > 0)
 				{
-					bool flag10 = serverListView1.SelectedIndex < 0;
-					if (!flag10)
+					if (serverListView1.SelectedIndex >= 0)
 					{
 						int num2 = serverListView1.IndexFromPoint(e.Location);
-						bool flag11 = num2 == -1;
-						if (!flag11)
+						if (num2 != -1)
 						{
-							bool flag12 = num2 == serverListView1.SelectedIndex;
-							if (flag12)
+							if (num2 == serverListView1.SelectedIndex)
 							{
-								bool flag13 = serverListView1.SelectedItem != null;
-								if (flag13)
+								if (serverListView1.SelectedItem != null)
 								{
-									bool flag14 = serverListView1.SelectedItem.ToString().Length != 0;
-									if (flag14)
+									if (serverListView1.SelectedItem.ToString().Length != 0)
 									{
 										FTPListItem ftplistItem2 = (FTPListItem)serverListView1.Items[serverListView1.SelectedIndex];
-										bool flag15 = ftplistItem2.tipo == FTPListItem.TIPO.FOLDER;
-										if (flag15)
+										if (ftplistItem2.tipo == FTPListItem.TIPO.FOLDER)
 										{
 											// "." and ".." both go up one level, and never above
 											// an empty path. Any other folder name is pushed as a
 											// new segment.
-											bool flag16 = ftplistItem2.nome == "." || ftplistItem2.nome == "..";
-											if (flag16)
+											if (ftplistItem2.nome == "." || ftplistItem2.nome == "..")
 											{
-												bool flag17 = RootIterations.Count > 0;
-												if (flag17)
+												if (RootIterations.Count > 0)
 												{
 													RootIterations.RemoveAt(RootIterations.Count - 1);
 												}
@@ -143,29 +126,25 @@ namespace wEditor
 		private string GetFileSize(double byteCount)
 		{
 			string result = "0 Bytes";
-			bool flag = byteCount >= 1073741824.0;
-			if (flag)
+			if (byteCount >= 1073741824.0)
 			{
 				result = string.Format("{0:##.##}", byteCount / 1073741824.0) + " GB";
 			}
 			else
 			{
-				bool flag2 = byteCount >= 1048576.0;
-				if (flag2)
+				if (byteCount >= 1048576.0)
 				{
 					result = string.Format("{0:##.##}", byteCount / 1048576.0) + " MB";
 				}
 				else
 				{
-					bool flag3 = byteCount >= 1024.0;
-					if (flag3)
+					if (byteCount >= 1024.0)
 					{
 						result = string.Format("{0:##.##}", byteCount / 1024.0) + " KB";
 					}
 					else
 					{
-						bool flag4 = byteCount > 0.0 && byteCount < 1024.0;
-						if (flag4)
+						if (byteCount > 0.0 && byteCount < 1024.0)
 						{
 							result = byteCount.ToString() + " Bytes";
 						}
@@ -227,8 +206,7 @@ namespace wEditor
 		private void ImageUpload_Load(object sender, EventArgs e)
 		{
 			serverListView1.Items.Clear();
-			string name = weditor.Name;
-			string directoryName = Path.GetDirectoryName(name);
+			string directoryName = Path.GetDirectoryName(weditor.Name);
 			// The editor file's folder becomes the starting folder. For example
 			// "site\blog\post.html" gives ["site","blog"], joined later as "site/blog". A bare
 			// file name gives no segments.
@@ -236,34 +214,27 @@ namespace wEditor
 			{
 				'\\'
 			}, StringSplitOptions.RemoveEmptyEntries);
-			List<string> list = array.ToList<string>();
-			RootIterations.AddRange(list);
-			List<string> list2 = new List<string>();
-			bool flag = server != null;
-			if (flag)
+			RootIterations.AddRange(array);
+			if (server != null)
 			{
 				FTPClient ftpclient = new FTPClient(server);
 				string empty = string.Empty;
 				string text = string.Join("/", (from x in RootIterations
 											   select x.ToString()).ToArray<string>());
-				bool flag2 = string.IsNullOrEmpty(text);
-				if (flag2)
+				if (string.IsNullOrEmpty(text))
 				{
 					// With no segments the joined path is empty, so "../" is passed to RootDir
 					// instead.
 					text = "../";
 				}
-				List<FTPListItem> list3 = ftpclient.RootDir(out empty, text);
-				foreach (FTPListItem ftplistItem in list3)
+				foreach (FTPListItem ftplistItem in ftpclient.RootDir(out empty, text))
 				{
 					ListViewFTP listViewFTP = new ListViewFTP(ftplistItem);
-					bool flag3 = listViewFTP.filetype == ListViewFTP.FilePipe.FOLDER;
-					if (flag3)
+					if (listViewFTP.filetype == ListViewFTP.FilePipe.FOLDER)
 					{
 						serverListView1.Items.Add(ftplistItem);
 					}
-					bool flag4 = listViewFTP.filetype == ListViewFTP.FilePipe.IMAGE;
-					if (flag4)
+					if (listViewFTP.filetype == ListViewFTP.FilePipe.IMAGE)
 					{
 						serverListView1.Items.Add(ftplistItem);
 					}
@@ -278,22 +249,18 @@ namespace wEditor
 			string empty = string.Empty;
 			string text = string.Join("/", (from x in RootIterations
 											select x.ToString()).ToArray<string>());
-			bool flag = string.IsNullOrEmpty(text);
-			if (flag)
+			if (string.IsNullOrEmpty(text))
 			{
 				text = "../";
 			}
-			List<FTPListItem> list = ftpclient.RootDir(out empty, text);
-			foreach (FTPListItem ftplistItem in list)
+			foreach (FTPListItem ftplistItem in ftpclient.RootDir(out empty, text))
 			{
 				ListViewFTP listViewFTP = new ListViewFTP(ftplistItem);
-				bool flag2 = listViewFTP.filetype == ListViewFTP.FilePipe.FOLDER;
-				if (flag2)
+				if (listViewFTP.filetype == ListViewFTP.FilePipe.FOLDER)
 				{
 					serverListView1.Items.Add(ftplistItem);
 				}
-				bool flag3 = listViewFTP.filetype == ListViewFTP.FilePipe.IMAGE;
-				if (flag3)
+				if (listViewFTP.filetype == ListViewFTP.FilePipe.IMAGE)
 				{
 					serverListView1.Items.Add(ftplistItem);
 				}
@@ -308,8 +275,7 @@ namespace wEditor
 		{
 			OpenFileDialog openFileDialog = new OpenFileDialog();
 			openFileDialog.Filter = "Image files (*.jpg, *.jpeg, *.jpe, *.jfif, *.png, *.webp) | *.jpg; *.jpeg; *.jpe; *.jfif; *.png; *.webp";
-			bool flag = openFileDialog.ShowDialog() == DialogResult.OK;
-			if (flag)
+			if (openFileDialog.ShowDialog() == DialogResult.OK)
 			{
 				FiltToUp = openFileDialog.FileName;
 				Image image = Image.FromFile(FiltToUp);
@@ -317,8 +283,7 @@ namespace wEditor
 				// handler. The replaced preview is released first.
 				if (pictureBox1x.Image != null) pictureBox1x.Image.Dispose();
 				pictureBox1x.Image = (Image)image.Clone();
-				bool flag2 = image.Size.Width < 445;
-				if (flag2)
+				if (image.Size.Width < 445)
 				{
 					pictureBox1x.SizeMode = PictureBoxSizeMode.CenterImage;
 				}
@@ -395,8 +360,7 @@ namespace wEditor
 		private void button4_Click(object sender, EventArgs e)
 		{
 			// A file name is required. The alt text may be empty.
-			bool flag = !string.IsNullOrEmpty(textBox21.Text);
-			if (flag)
+			if (!string.IsNullOrEmpty(textBox21.Text))
 			{
 				ImageOut = textBox21.Text;
 				TextOut = textBox22.Text;
@@ -407,8 +371,7 @@ namespace wEditor
 
 		protected override void Dispose(bool disposing)
 		{
-			bool flag = disposing && components != null;
-			if (flag)
+			if (disposing && components != null)
 			{
 				components.Dispose();
 			}
