@@ -37,10 +37,10 @@ namespace wEditor
 				{
 					if (serverListView1.SelectedIndex >= 0)
 					{
-						int num = serverListView1.IndexFromPoint(e.Location);
-						if (num != -1)
+						int index = serverListView1.IndexFromPoint(e.Location);
+						if (index != -1)
 						{
-							if (num == serverListView1.SelectedIndex)
+							if (index == serverListView1.SelectedIndex)
 							{
 								if (serverListView1.SelectedItem != null)
 								{
@@ -80,22 +80,22 @@ namespace wEditor
 				{
 					if (serverListView1.SelectedIndex >= 0)
 					{
-						int num2 = serverListView1.IndexFromPoint(e.Location);
-						if (num2 != -1)
+						int index = serverListView1.IndexFromPoint(e.Location);
+						if (index != -1)
 						{
-							if (num2 == serverListView1.SelectedIndex)
+							if (index == serverListView1.SelectedIndex)
 							{
 								if (serverListView1.SelectedItem != null)
 								{
 									if (serverListView1.SelectedItem.ToString().Length != 0)
 									{
-										FTPListItem ftplistItem2 = (FTPListItem)serverListView1.Items[serverListView1.SelectedIndex];
-										if (ftplistItem2.tipo == FTPListItem.TIPO.FOLDER)
+										FTPListItem ftplistItem = (FTPListItem)serverListView1.Items[serverListView1.SelectedIndex];
+										if (ftplistItem.tipo == FTPListItem.TIPO.FOLDER)
 										{
 											// "." and ".." both go up one level, and never above
 											// an empty path. Any other folder name is pushed as a
 											// new segment.
-											if (ftplistItem2.nome == "." || ftplistItem2.nome == "..")
+											if (ftplistItem.nome == "." || ftplistItem.nome == "..")
 											{
 												if (RootIterations.Count > 0)
 												{
@@ -104,7 +104,7 @@ namespace wEditor
 											}
 											else
 											{
-												RootIterations.Add(ftplistItem2.nome);
+												RootIterations.Add(ftplistItem.nome);
 											}
 											// The listing is rebuilt from RootIterations after
 											// every change, so the list and the path stay in step.
@@ -187,18 +187,18 @@ namespace wEditor
 
 		public static Image ScaleImage(Image image, int maxWidth, int maxHeight)
 		{
-			double num = (double)maxWidth / (double)image.Width;
-			double num2 = (double)maxHeight / (double)image.Height;
+			double ratioX = (double)maxWidth / image.Width;
+			double ratioY = (double)maxHeight / image.Height;
 			// The smaller ratio keeps the aspect ratio inside both limits. For example 1000x500
 			// into 400x400 gives min(0.4, 0.8) = 0.4, so 400x200. Sizes are truncated, and smaller
 			// images are scaled up.
-			double num3 = Math.Min(num, num2);
-			int num4 = (int)((double)image.Width * num3);
-			int num5 = (int)((double)image.Height * num3);
-			Bitmap bitmap = new Bitmap(num4, num5);
+			double ratio = Math.Min(ratioX, ratioY);
+			int width = (int)(image.Width * ratio);
+			int height = (int)(image.Height * ratio);
+			Bitmap bitmap = new Bitmap(width, height);
 			using (Graphics graphics = Graphics.FromImage(bitmap))
 			{
-				graphics.DrawImage(image, 0, 0, num4, num5);
+				graphics.DrawImage(image, 0, 0, width, height);
 			}
 			return bitmap;
 		}
@@ -210,24 +210,23 @@ namespace wEditor
 			// The editor file's folder becomes the starting folder. For example
 			// "site\blog\post.html" gives ["site","blog"], joined later as "site/blog". A bare
 			// file name gives no segments.
-			string[] array = directoryName.Split(new char[]
+			string[] segments = directoryName.Split(new char[]
 			{
 				'\\'
 			}, StringSplitOptions.RemoveEmptyEntries);
-			RootIterations.AddRange(array);
+			RootIterations.AddRange(segments);
 			if (server != null)
 			{
 				FTPClient ftpclient = new FTPClient(server);
 				string empty = string.Empty;
-				string text = string.Join("/", (from x in RootIterations
-											   select x.ToString()).ToArray<string>());
-				if (string.IsNullOrEmpty(text))
+				string folder = string.Join("/", RootIterations);
+				if (string.IsNullOrEmpty(folder))
 				{
 					// With no segments the joined path is empty, so "../" is passed to RootDir
 					// instead.
-					text = "../";
+					folder = "../";
 				}
-				foreach (FTPListItem ftplistItem in ftpclient.RootDir(out empty, text))
+				foreach (FTPListItem ftplistItem in ftpclient.RootDir(out empty, folder))
 				{
 					ListViewFTP listViewFTP = new ListViewFTP(ftplistItem);
 					if (listViewFTP.filetype == ListViewFTP.FilePipe.FOLDER)
@@ -247,13 +246,12 @@ namespace wEditor
 			serverListView1.Items.Clear();
 			FTPClient ftpclient = new FTPClient(server);
 			string empty = string.Empty;
-			string text = string.Join("/", (from x in RootIterations
-											select x.ToString()).ToArray<string>());
-			if (string.IsNullOrEmpty(text))
+			string folder = string.Join("/", RootIterations);
+			if (string.IsNullOrEmpty(folder))
 			{
-				text = "../";
+				folder = "../";
 			}
-			foreach (FTPListItem ftplistItem in ftpclient.RootDir(out empty, text))
+			foreach (FTPListItem ftplistItem in ftpclient.RootDir(out empty, folder))
 			{
 				ListViewFTP listViewFTP = new ListViewFTP(ftplistItem);
 				if (listViewFTP.filetype == ListViewFTP.FilePipe.FOLDER)
@@ -312,25 +310,24 @@ namespace wEditor
 		private void butUpl_Click(object sender, EventArgs e)
 		{
 			string extension = Path.GetExtension(FiltToUp);
-			string text = NewShort + extension;
+			string fileName = NewShort + extension;
 			// RunWorkerAsync throws if the worker is still busy, so the button stays off until
 			// RunWorkerCompleted.
 			butUpl.Enabled = false;
-			backgroundWorker1.RunWorkerAsync(text);
+			backgroundWorker1.RunWorkerAsync(fileName);
 			// RunWorkerCompleted runs later on the UI thread, so FiltInop is already set when it
 			// reads it.
-			FiltInop = text;
+			FiltInop = fileName;
 		}
 
 		private void backgroundWorker1_DoWork(object sender, DoWorkEventArgs e)
 		{
 			// Runs on the worker thread. The worker is passed to UploadFile so it can report
 			// progress.
-			string text = string.Join("/", (from x in RootIterations
-											select x.ToString()).ToArray<string>());
+			string folder = string.Join("/", RootIterations);
 			FTPClient ftpclient = new FTPClient(server);
 			LocalFile file = new LocalFile(FiltToUp);
-			ftpclient.UploadFile(file, backgroundWorker1, text, e.Argument.ToString());
+			ftpclient.UploadFile(file, backgroundWorker1, folder, e.Argument.ToString());
 		}
 
 		private void backgroundWorker1_ProgressChanged(object sender, ProgressChangedEventArgs e)
