@@ -17,12 +17,6 @@ namespace wEditor
 {
     public partial class Form1 : Form
     {
-        private static class ae
-        {
-            public static CallSite<Func<CallSite, object, object>> eq;
-        }
-
-
         public class EditWithRapier
         {
             public EditWithRapier()
