@@ -57,7 +57,7 @@ namespace wEditor
         {
             try
             {
-                object selectedItem = (object)((ToolStripComboBox)FontBox).SelectedItem;
+                object selectedItem = FontBox.SelectedItem;
                 htmlEditor1.Exec(HtmlAction.fontName, selectedItem);
             }catch(Exception) { }
         }

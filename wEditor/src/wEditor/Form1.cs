@@ -468,7 +468,7 @@ namespace wEditor
                         Assembly assembly = Assembly.LoadFrom(f);
                         foreach (MethodInfo method in assembly.GetTypes()[0].GetMethods(BindingFlags.Static | BindingFlags.Public))
                         {
-                            ToolStripMenuItem nbtn9 = new ToolStripMenuItem(method.Name.ToString());
+                            ToolStripMenuItem nbtn9 = new ToolStripMenuItem(method.Name);
                             // The item's Name carries the plugin path, and its Text carries the
                             // method name, so the click handler can find which assembly and method
                             // to call.
@@ -686,7 +686,7 @@ namespace wEditor
             foreach (string Tag in strArray)
             {
                 ToolStrip wPanel = new ToolStrip();
-                this.splitContainer2.Panel2.Controls.Add((Control)wPanel);
+                this.splitContainer2.Panel2.Controls.Add(wPanel);
                 wPanel.Dock = DockStyle.Bottom;
                 wPanel.GripStyle = ToolStripGripStyle.Hidden;
                 wPanel.RenderMode = ToolStripRenderMode.System;

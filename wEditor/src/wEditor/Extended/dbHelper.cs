@@ -36,7 +36,7 @@ namespace wEditor.Extended
             if (r.status == false)
             {
                 if(r.exception!=null)
-                textBoxResult.Text = r.exception.Message.ToString();
+                textBoxResult.Text = r.exception.Message;
                 richTExcept.Text = r.QUERY;
             }
             else
@@ -386,8 +386,8 @@ namespace wEditor.Extended
                 {
                     var dgid = new DataGridViewTextBoxColumn();
                     dgid.Tag = p;
-                    dgid.HeaderText = p.NAME.ToString();
-                    dgid.Name = p.NAME.ToString();
+                    dgid.HeaderText = p.NAME;
+                    dgid.Name = p.NAME;
             
                     dataGridView1.Columns.Add(dgid);
                 }
@@ -440,8 +440,8 @@ namespace wEditor.Extended
                 {
                     var dgid = new DataGridViewTextBoxColumn();
                     dgid.Tag = p;
-                    dgid.HeaderText = p.NAME.ToString();
-                    dgid.Name = p.NAME.ToString();
+                    dgid.HeaderText = p.NAME;
+                    dgid.Name = p.NAME;
 
                     dataGridView1.Columns.Add(dgid );
 
@@ -485,9 +485,9 @@ namespace wEditor.Extended
             foreach (Database.SqlColum item in c)
             {
                 if (php)
-                    items.Add("'$" + item.NAME.ToString() + "'");
+                    items.Add("'$" + item.NAME + "'");
                 else
-                    items.Add("`" + item.NAME.ToString() + "`");
+                    items.Add("`" + item.NAME + "`");
             }
             var itms = string.Join(", ", items.ToArray());
             return itms;
@@ -502,7 +502,7 @@ namespace wEditor.Extended
                 {
                     // Example: id and name give "$id='';\r\n $name='';\r\n" plus a final line
                     // break. Joining with a space indents every line after the first.
-                    items.Add("$" + item.NAME.ToString() + "='';\r\n");
+                    items.Add("$" + item.NAME + "='';\r\n");
                 }
                 var allitms = string.Join(" ", items.ToArray());
 
@@ -516,7 +516,7 @@ namespace wEditor.Extended
             var items = new List<string>();            
                 foreach (Database.SqlColum item in dbListTables2.Items)
                 {
-                    items.Add("$" + item.NAME.ToString() + "='';\r\n");
+                    items.Add("$" + item.NAME + "='';\r\n");
                 }
             var allitms = string.Join(" ", items.ToArray());
 
@@ -534,9 +534,9 @@ namespace wEditor.Extended
                 // checkINCPHP decides the form: "`name`='$name'" when checked, "`name`=''"
                 // otherwise.
                 if (checkINCPHP.Checked)
-                    items.Add("`" + item.NAME.ToString() + "`='$" + item.NAME.ToString() + "'");
+                    items.Add("`" + item.NAME + "`='$" + item.NAME + "'");
                 else
-                    items.Add("`" + item.NAME.ToString() + "`=''");
+                    items.Add("`" + item.NAME + "`=''");
       
 
 
@@ -556,9 +556,9 @@ namespace wEditor.Extended
                 foreach (Database.SqlColum item in dbListTables2.SelectedItems)
                 {
                     if (checkINCPHP.Checked)
-                        items.Add("`" + item.NAME.ToString() + "`='$" + item.NAME.ToString() + "'");
+                        items.Add("`" + item.NAME + "`='$" + item.NAME + "'");
                     else
-                        items.Add("`" + item.NAME.ToString() + "`=''");
+                        items.Add("`" + item.NAME + "`=''");
 
 
 
@@ -583,7 +583,7 @@ namespace wEditor.Extended
             { 
                 foreach (Database.SqlColum item in dbListTables2.SelectedItems)
                 {
-                    items.Add("`" + item.NAME.ToString() + "`");
+                    items.Add("`" + item.NAME + "`");
                 }
 
             }
@@ -591,7 +591,7 @@ namespace wEditor.Extended
             {
                 foreach (Database.SqlColum item in dbListTables2.Items)
                 {
-                    items.Add("`" + item.NAME.ToString() + "`");
+                    items.Add("`" + item.NAME + "`");
                 }
             }
 
@@ -614,13 +614,13 @@ namespace wEditor.Extended
                     // With PHP values, the primary key is sent as null so that an AUTO_INCREMENT
                     // key gets its value from the server. Example: id (pri) and name give "null,
                     // '$name'". Key types are compared lower-cased, so PRI matches.
-                    if (item.KEYTIPE.ToString().ToLower() == "pri")
+                    if (item.KEYTIPE.ToLower() == "pri")
                         items.Add("null");
                     else
-                        items.Add("'$" + item.NAME.ToString() + "'");
+                        items.Add("'$" + item.NAME + "'");
                 }
                 else
-                    items.Add("`" + item.NAME.ToString() + "`");
+                    items.Add("`" + item.NAME + "`");
             }
             var itms = string.Join(", ", items.ToArray());
 
@@ -762,7 +762,7 @@ namespace wEditor.Extended
             {
                 foreach (Database.SqlColum item in dbListTables2.SelectedItems)
                 {
-                    items.Add("$" + item.NAME.ToString());
+                    items.Add("$" + item.NAME);
                 }
                 a = string.Join(", ", items.ToArray());
             }
@@ -770,7 +770,7 @@ namespace wEditor.Extended
             {
                 foreach (Database.SqlColum item in dbListTables2.Items)
                 {
-                        items.Add("$" + item.NAME.ToString());
+                        items.Add("$" + item.NAME);
                 }
                 a = string.Join(", ", items.ToArray());
             }
@@ -854,7 +854,7 @@ namespace wEditor.Extended
 
                 // Text-type values open in the owner's editor instead of the grid. Owner must be a
                 // Form1 here or the cast throws.
-                if (COL.TYPE.ToString() == "mediumtext" || COL.TYPE.ToString() == "longtext" || COL.TYPE.ToString() == "text")
+                if (COL.TYPE == "mediumtext" || COL.TYPE == "longtext" || COL.TYPE == "text")
                 {
                     var CELLVALUE = string.Empty;
                     if (dataGridView1.Rows[e.RowIndex].Cells[e.ColumnIndex].Value != null)
@@ -868,7 +868,7 @@ namespace wEditor.Extended
                     // Primary key cells never start an inline edit, since UPDATE and DELETE find
                     // the row by that key. The grid uses EditProgrammatically, so this BeginEdit
                     // is the only way inline editing starts.
-                    if (COL.KEYTIPE.ToString().ToLower() != "pri")
+                    if (COL.KEYTIPE.ToLower() != "pri")
                         dataGridView1.BeginEdit(true);
                 }
             }
@@ -884,7 +884,7 @@ namespace wEditor.Extended
             // Built before the cell is overwritten, so the WHERE clause reads the row's key as it
             // stood. Example: column name, value O'Neil and key id 7 give UPDATE `t` SET
             // `name`='O\'Neil' WHERE  `id`='7'. A null value is written as ''.
-            var Q = "UPDATE `" + selectedTable + "` SET `" + COL.NAME.ToString() + "`='" + MySqlHelper.EscapeString(Value ?? string.Empty) + "' WHERE " + GETPRIMARYKEYNAME(RowIndex);
+            var Q = "UPDATE `" + selectedTable + "` SET `" + COL.NAME + "`='" + MySqlHelper.EscapeString(Value ?? string.Empty) + "' WHERE " + GETPRIMARYKEYNAME(RowIndex);
             richTExcept.Text = Q;
 
             dataGridView1.Rows[RowIndex].Cells[ColumnIndex].Value = Value;
@@ -926,10 +926,10 @@ namespace wEditor.Extended
             var txt = "";
             foreach (Database.SqlColum p in dbListTables2.Items)
             {
-                if (p.KEYTIPE.ToString().ToLower() == "pri")
+                if (p.KEYTIPE.ToLower() == "pri")
                 {
                     var K = dataGridView1.Rows[rowIndex].Cells[Convert.ToInt32(p.INDEX.ToString())].Value.ToString();
-                    txt = " `" + p.NAME.ToString() + "`='" + MySqlHelper.EscapeString(K) + "'";
+                    txt = " `" + p.NAME + "`='" + MySqlHelper.EscapeString(K) + "'";
                 }
             }
             return txt;
@@ -972,7 +972,7 @@ namespace wEditor.Extended
             {
                 foreach (Database.SqlColum p in dbListTables2.Items)
                 {
-                    if (p.KEYTIPE.ToString().ToLower() == "pri")
+                    if (p.KEYTIPE.ToLower() == "pri")
                         key = p;
                 }
             }
@@ -995,7 +995,7 @@ namespace wEditor.Extended
             
                         if (COL.NAME == null)
                             COL = p;
-                        if (p.KEYTIPE.ToString().ToLower()=="pri")
+                        if (p.KEYTIPE.ToLower()=="pri")
                         PRI = p;
 
                     }
@@ -1007,7 +1007,7 @@ namespace wEditor.Extended
 
                 if (PRI.NAME!=null)
                 { 
-                    Q = Q + " (`" + PRI.NAME.ToString() + "`) VALUES (null)";
+                    Q = Q + " (`" + PRI.NAME + "`) VALUES (null)";
 
                     Database.SqlResult r = new Database.SqlResult();
                     Database.QUERY(Q, Database.Mode.insert, out r,CurrentServer,"");
@@ -1100,7 +1100,7 @@ namespace wEditor.Extended
                 var key = GetKEY();
                 // With no key column no row can be named, so nothing is deleted.
                 if (key.NAME == null) return;
-                var kN =key.NAME.ToString();
+                var kN =key.NAME;
                 var kV = dataGridView1.Rows[RI ].Cells[Convert.ToInt32(key.INDEX)].Value ;
 
 
