@@ -640,9 +640,9 @@ namespace wEditor
                         resultes.Add(STBLOCK);
                     }
                     listBox1.Items.Clear();
-                    foreach (SeoBlock _block2 in resultes)
+                    foreach (SeoBlock seoBlock in resultes)
                     {
-                        listBox1.Items.Add(_block2);
+                        listBox1.Items.Add(seoBlock);
                     }
                     SeoRSTXT.Text = sb.ToString();
                 }

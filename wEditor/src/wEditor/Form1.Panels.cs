@@ -74,10 +74,10 @@ namespace wEditor
 							if (ui.Contains("on line"))
 							{
 								var p = ui.Split(' ');
-								var num = Convert.ToInt32(p.Last()) * 1;
+								var lineNumber = Convert.ToInt32(p.Last());
 
-								editor.CallTipShow((editor.Lines[num - 1].Position), perror + " Line: " + (num) + "");
-								ADD2NOT(perror + " Line: " + (num), Notify.DANGER);
+								editor.CallTipShow(editor.Lines[lineNumber - 1].Position, perror + " Line: " + lineNumber);
+								ADD2NOT(perror + " Line: " + lineNumber, Notify.DANGER);
 
 							}
 						}

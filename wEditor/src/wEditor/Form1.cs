@@ -460,25 +460,25 @@ namespace wEditor
                 {
                     try
                     {
-                        ToolStripMenuItem btn9 = new ToolStripMenuItem();
-                        btn9.Text = Path.GetFileNameWithoutExtension(f);
+                        ToolStripMenuItem pluginItem = new ToolStripMenuItem();
+                        pluginItem.Text = Path.GetFileNameWithoutExtension(f);
                         
                         // Assembly.LoadFrom keeps the file locked for the life of the process, so
                         // a plugin cannot be replaced while the editor runs.
                         Assembly assembly = Assembly.LoadFrom(f);
                         foreach (MethodInfo method in assembly.GetTypes()[0].GetMethods(BindingFlags.Static | BindingFlags.Public))
                         {
-                            ToolStripMenuItem nbtn9 = new ToolStripMenuItem(method.Name);
+                            ToolStripMenuItem methodItem = new ToolStripMenuItem(method.Name);
                             // The item's Name carries the plugin path, and its Text carries the
                             // method name, so the click handler can find which assembly and method
                             // to call.
-                            nbtn9.Name = f;
+                            methodItem.Name = f;
                             // A failing plugin, whether it cannot load or has no types, throws
                             // into the catch below and is skipped without stopping the others.
-                            nbtn9.Click += new EventHandler(Olew_Click);
-                            btn9.DropDown.Items.Add(nbtn9);
+                            methodItem.Click += new EventHandler(Olew_Click);
+                            pluginItem.DropDown.Items.Add(methodItem);
                         }
-                        PlugTools.DropDownItems.Add(btn9);
+                        PlugTools.DropDownItems.Add(pluginItem);
                         nPlug++;
                     }
                     catch (Exception ex)
@@ -682,8 +682,8 @@ namespace wEditor
         {
             // One hidden toolbar is created per tag name, docked to the bottom of the composer
             // panel and tagged with that name so it can be found and shown later.
-            string[] strArray = "IMG|A|TEXTAREA|BUTTON|INPUT|DIV|P".Split('|');
-            foreach (string Tag in strArray)
+            string[] tagNames = "IMG|A|TEXTAREA|BUTTON|INPUT|DIV|P".Split('|');
+            foreach (string Tag in tagNames)
             {
                 ToolStrip wPanel = new ToolStrip();
                 this.splitContainer2.Panel2.Controls.Add(wPanel);

@@ -155,15 +155,15 @@ namespace wEditor.Extended
 
                 // Small 6pt font for the language tag, right-aligned via sf and nudged down 6
                 // pixels.
-                Font drawFont2 = new Font(this.Font.FontFamily, 6f, FontStyle.Regular);
-                Rectangle rectangle2 = new Rectangle(
+                Font langFont = new Font(this.Font.FontFamily, 6f, FontStyle.Regular);
+                Rectangle langRect = new Rectangle(
                         e.Bounds.X,
                         e.Bounds.Y + 6,
                         e.Bounds.Width,
                         e.Bounds.Height);
 
-                e.Graphics.DrawString(newOne.lang.ToString(), drawFont2, SystemBrushes.ActiveBorder, rectangle2, sf);
-                drawFont2.Dispose();
+                e.Graphics.DrawString(newOne.lang.ToString(), langFont, SystemBrushes.ActiveBorder, langRect, sf);
+                langFont.Dispose();
                 sf.Dispose();
 
 
@@ -243,17 +243,14 @@ namespace wEditor.Extended
                     base.SelectedItems.Add(itemUnderMouse);
                     StringBuilder builder = new StringBuilder();
                     // Every selected snippet goes into the drag, one per line, in selection order.
-                    foreach (ItPan item2 in base.SelectedItems)
-                        builder.AppendLine(item2.ToStri);
-                    string[] array = new string[1]
-                    {
-                     builder.ToString()
-                    };
-                    DataObject data2 = new DataObject(DataFormats.UnicodeText, array[0]);
-                    data2.SetData(DataFormats.StringFormat, array[0]);
+                    foreach (ItPan item in base.SelectedItems)
+                        builder.AppendLine(item.ToStri);
+                    string snippets = builder.ToString();
+                    DataObject data = new DataObject(DataFormats.UnicodeText, snippets);
+                    data.SetData(DataFormats.StringFormat, snippets);
 
                     // Blocks until the drop completes or is cancelled.
-                    DoDragDrop(data2, DragDropEffects.Copy);
+                    DoDragDrop(data, DragDropEffects.Copy);
 
 
 
