@@ -525,7 +525,7 @@ namespace wEditor.Extended
 
 
 
-        string GetALLItems2(bool php = false)
+        string GetALLSETItems(bool php = false)
         {
             var items = new List<string>();
 
@@ -547,7 +547,7 @@ namespace wEditor.Extended
             return itms;
         }
 
-        string GetALLItems2SELECTED()
+        string GetSELECTEDSETItems()
         {
             if(dbListTables2.SelectedItems.Count>0)
             {
@@ -575,7 +575,7 @@ namespace wEditor.Extended
         /// Selected columns, or every column when none is selected. The search builds its
         /// conditions from this list.
         /// </summary>
-        string GetALLItems7(bool php = false)
+        string GetSEARCHItems(bool php = false)
         {
             var items = new List<string>();
 
@@ -678,12 +678,12 @@ namespace wEditor.Extended
             // UPDATE. No WHERE is added here.
             if (dbListTables2.SelectedItems.Count == 0)
             {
-                richTExcept.AppendText("\r\nUPDATE `" + selectedTable + "` SET " + GetALLItems2());
+                richTExcept.AppendText("\r\nUPDATE `" + selectedTable + "` SET " + GetALLSETItems());
             }
             else
             {
                 richTExcept.Text = GetALLItemsSELECTEDTOPHP();
-                richTExcept.AppendText("\r\nUPDATE `" + selectedTable + "` SET " + GetALLItems2SELECTED());
+                richTExcept.AppendText("\r\nUPDATE `" + selectedTable + "` SET " + GetSELECTEDSETItems());
             }
         }
 
@@ -1036,7 +1036,7 @@ namespace wEditor.Extended
         {
             Database.SqlResult r = new Database.SqlResult();
 
-            var itms = GetALLItems7();
+            var itms = GetSEARCHItems();
 
             if (textToSearch.Text != "" && Database.tbSelected != "")
             {
