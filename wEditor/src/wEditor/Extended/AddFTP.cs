@@ -96,7 +96,7 @@ namespace wEditor.Extended
                 foreach (IFtpServer server in info.svrDictionary.Values)
                 {
                     servers.Add(server);
-                    _ = listView1.Items.Add(server.Host, 0);
+                    listView1.Items.Add(server.Host, 0);
                 }
             }
         }
