@@ -57,7 +57,7 @@ namespace wEditor
         {
             try
             {
-                object selectedItem = (object)((ToolStripComboBox)FontBox).SelectedItem;
+                object selectedItem = FontBox.SelectedItem;
                 htmlEditor1.Exec(HtmlAction.fontName, selectedItem);
             }catch(Exception) { }
         }
@@ -640,9 +640,9 @@ namespace wEditor
                         resultes.Add(STBLOCK);
                     }
                     listBox1.Items.Clear();
-                    foreach (SeoBlock _block2 in resultes)
+                    foreach (SeoBlock seoBlock in resultes)
                     {
-                        listBox1.Items.Add(_block2);
+                        listBox1.Items.Add(seoBlock);
                     }
                     SeoRSTXT.Text = sb.ToString();
                 }
